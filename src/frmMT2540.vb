@@ -1513,6 +1513,7 @@ Public Class frmMT2540
 
 
             End If
+            gFrmプリント範囲.CntHP.mcntHP_NAME = .mcntHP_NAME
 
         End With
     End Sub

@@ -918,26 +918,6 @@ Public Class frmMT2540_店舗分析
         Return intパス
     End Function
 
-    ''' <summary>
-    ''' Returns the store name. For an unknown store it returns message 87's text instead, or "" if
-    ''' that message is missing.
-    ''' </summary>
-    Public Function gFnc店舗名称取得(ByVal intCd As Integer) As String
-        gFnc店舗名称取得 = ""
-        With gobjTenpo
-            .mintKAISYA = gintIni会社
-            .mintCD = intCd
-            If .fncTENPO_Check = True Then
-                gFnc店舗名称取得 = .mstrTENPO_Name
-            Else
-                With gobjCommDB
-                    If .FncGET_MSG(87, 87) Then
-                        gFnc店舗名称取得 = .mstrMsg_1
-                    End If
-                End With
-            End If
-        End With
-    End Function
 
     Private Sub subＣＳＶ書出処理()
 

@@ -1,0 +1,3 @@
+Public Class mFrmRptPrintHinbanAnalysis
+    Inherits System.Windows.Forms.Form
+End Class

@@ -1,0 +1,3 @@
+Public Class mFrmRptPrintTenpoAnalysis
+    Inherits System.Windows.Forms.Form
+End Class
