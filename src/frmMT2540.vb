@@ -1410,6 +1410,7 @@ Public Class frmMT2540
                 CntFP.cntsubFP_Disp(5)
                 ' On From > To, focus returns to the To box and the message stays shown. Any valid
                 ' pair clears the message.
+                gblnFlgGuidMsg残す = True
                 txt売上期間T.Focus()
             End With
         Else
@@ -1426,6 +1427,7 @@ Public Class frmMT2540
                     CntFP.mcntFPstrMsg = .mstrMsg_1
                 End If
                 CntFP.cntsubFP_Disp(5)
+                gblnFlgGuidMsg残す = True
                 txt初回投入日T.Focus()
             End With
 
@@ -2019,9 +2021,8 @@ Public Class frmMT2540
             .mintTenpo_S = CInt(gudt項目Data(1).mlngInitFrom)
             .mintTenpo_E = CInt(gudt項目Data(1).mlngInitTo)
 
-            gudt検索条件.intTenpo_Sel = 0
             ' intTenpo_Max from the previous confirmed selection is passed back in. The code lists
-            ' are rebuilt only when the dialog is confirmed.
+            ' and the count are rebuilt only when the dialog is confirmed.
             .mintTenpo_Max = gudt検索条件.intTenpo_Max
             .gobjcommDB.mbln起動終了No_Log = True
             .ShowDialog()
@@ -2375,7 +2376,6 @@ Public Class frmMT2540
             .mintBumon_S = CInt(gudt項目Data(6).mlngInitFrom)
             .mintBumon_E = CInt(gudt項目Data(6).mlngInitTo)
 
-            gudt検索条件.intBumon_Sel = 0
             .mintBumon_Max = gudt検索条件.intBumon_Max
             .gobjcommDB.mbln起動終了No_Log = True
             .ShowDialog()
@@ -2385,7 +2385,7 @@ Public Class frmMT2540
                 '部門初期化
                 strBumonTo = ""
                 strBumonNMTo = ""
-                gudt検索条件.intSiire_Sel = 0
+                gudt検索条件.intBumon_Sel = 0
 
                 For i = 0 To .mintBumon_Max - 1
 
@@ -2429,7 +2429,6 @@ Public Class frmMT2540
             .mintSiire_E = CInt(gudt項目Data(7).mlngInitTo)
 
             .mintSiire_Max = gudt検索条件.intSiire_Max
-            gudt検索条件.intSiire_Sel = 0
             .gobjcommDB.mbln起動終了No_Log = True
             .ShowDialog()
 

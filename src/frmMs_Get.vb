@@ -1,3 +1,10 @@
+'******************************************************************************
+'   機能：マスタ検索
+'         mintInMaster 30 = 品番（会社 mintInKaisya の HINBAN）を一覧表示し、
+'         選んだコードを mstrOutCD に返す（ダブルクリック / Enter / F12 決定）。
+'         F1 戻る / Esc では mblnOutFlag = False。
+'   備考：条件 mblnInCond1_Flag / mblnInCond2_Flag は品番では使わない。
+'******************************************************************************
 Public Class frmMs_Get
     Inherits System.Windows.Forms.Form
 
@@ -7,4 +14,95 @@ Public Class frmMs_Get
     Public mlngInCond1_From, mlngInCond1_To, mlngInCond2_From, mlngInCond2_To As Long
     Public mblnOutFlag As Boolean
     Public mstrOutCD As String = ""
+
+    Friend WithEvents CntHP As New cntHaedPanel.cntHeadPanel
+    Friend WithEvents CntFP As New cntFkeyPanel.cntFkeyPanel
+    Friend WithEvents lvwMaster As New ListView
+
+    Public Sub New()
+        Me.Font = New Font("ＭＳ ゴシック", 12.0!)
+        Me.FormBorderStyle = FormBorderStyle.FixedDialog
+        Me.StartPosition = FormStartPosition.CenterParent
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.ShowInTaskbar = False
+        Me.KeyPreview = True
+        Me.ClientSize = New Size(608, 560)
+
+        Frm自由選択.subInit_Panel(Me, CntHP, CntFP)
+        CntFP.Top = 460
+
+        With lvwMaster
+            .Name = "lvwMaster"
+            .SetBounds(8, 52, 592, 400)
+            .View = View.Details
+            .FullRowSelect = True
+            .MultiSelect = False
+            .HideSelection = False
+            .Columns.Add("品番", 180)
+            .Columns.Add("名称", 380)
+        End With
+        Me.Controls.Add(lvwMaster)
+    End Sub
+
+    '--------------------------------------------------------------------------
+    '   機能：表示のたびに一覧を作り直す
+    '--------------------------------------------------------------------------
+    Private Sub frmMs_Get_VisibleChanged(sender As Object, e As EventArgs) Handles MyBase.VisibleChanged
+        If Me.Visible = False Then Exit Sub
+
+        mblnOutFlag = False
+        mstrOutCD = ""
+        lvwMaster.Items.Clear()
+        If mintInMaster = 30 Then
+            Me.Text = "品番検索"
+            Dim cmd As New OracleClient.OracleCommand("SELECT HINBAN, NM FROM HINBAN WHERE KAISYA = :KAISYA ORDER BY HINBAN", mcnnMate)
+            cmd.Parameters.AddWithValue("KAISYA", mintInKaisya)
+            lvwMaster.BeginUpdate()
+            Using dr As OracleClient.OracleDataReader = cmd.ExecuteReader()
+                While dr.Read()
+                    lvwMaster.Items.Add(New ListViewItem(New String() {CStr(dr("HINBAN")).Trim, CStr(dr("NM")).Trim}))
+                End While
+            End Using
+            lvwMaster.EndUpdate()
+        End If
+        CntHP.mcntHP_NAME(0) = Me.Text
+        CntHP.mcntHP_Disp()
+
+        If lvwMaster.Items.Count > 0 Then
+            lvwMaster.Items(0).Selected = True
+            lvwMaster.Items(0).Focused = True
+        End If
+        lvwMaster.Focus()
+    End Sub
+
+    Private Sub frmMs_Get_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
+        Select Case e.KeyCode
+            Case Keys.F1 To Keys.F12
+                CntFP.cntFkey_Down_Chk(e.KeyCode - 111)
+            Case Keys.Escape
+                CntFP.cntFkey_Down_Chk(1)
+            Case Keys.Enter
+                CntFP.cntFkey_Down_Chk(12)
+        End Select
+    End Sub
+
+    Private Sub lvwMaster_DoubleClick(sender As Object, e As EventArgs) Handles lvwMaster.DoubleClick
+        CntFP.cntFkey_Down_Chk(12)
+    End Sub
+
+    Private Sub CntFP_cntFkey_Down(ByVal intKey As Integer) Handles CntFP.cntFkey_Down
+        Select Case intKey
+            Case 1
+                '-------    戻る    -------
+                mblnOutFlag = False
+                Me.DialogResult = DialogResult.Cancel
+            Case 12
+                '-------    決定（選択行がなければ何もしない）    -------
+                If lvwMaster.SelectedItems.Count = 0 Then Exit Sub
+                mstrOutCD = lvwMaster.SelectedItems(0).Text
+                mblnOutFlag = True
+                Me.DialogResult = DialogResult.OK
+        End Select
+    End Sub
 End Class
