@@ -70,7 +70,12 @@ Public Class Frm集計明細
         gstrHINBANTo = ""
     End Sub
 
-    Private Sub Frm集計明細_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
+    ' Shown comes only at the first showing; the form is shown once per run.
+    Private Sub Frm集計明細_VisibleChanged(sender As Object, e As EventArgs) Handles MyBase.VisibleChanged
+        If Me.Visible Then Me.BeginInvoke(New MethodInvoker(AddressOf sub集計実行))
+    End Sub
+
+    Private Sub sub集計実行()
         Me.Refresh()
         gblnCancel = Not fnc集計()
         Me.Close()
