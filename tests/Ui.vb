@@ -1,14 +1,14 @@
 ''' <summary>
 ''' Test helper: runs test code on one STA thread (Windows Forms under Mono wants one UI thread)
-''' and answers modal boxes the code under test opens, through a Windows Forms timer that ticks
-''' inside their modal loop.
+''' and answers modal boxes the code under test opens, through Windows Forms timers that tick
+''' inside their modal loops.
 ''' </summary>
 Friend Module Ui
     Private ReadOnly mqueWork As New Concurrent.BlockingCollection(Of Action)
     Private mthdUi As Threading.Thread
-    Private ReadOnly mqueAnswer As New Queue(Of Action(Of Form))
-    Private mtmr As Timer
-    Private ReadOnly mlstSeen As New List(Of Form)
+    Private ReadOnly mlstPending As New List(Of Action(Of Form))
+    Private ReadOnly mlstAnswering As New List(Of Form)
+    Private mexAnswer As Exception
 
     ''' <summary>Texts of the modal boxes answered so far (Form.Text, or a message box's message).</summary>
     Public ReadOnly Shown As New List(Of String)
@@ -28,11 +28,13 @@ Friend Module Ui
         Using done As New Threading.ManualResetEventSlim()
             mqueWork.Add(Sub()
                              Try
+                                 mexAnswer = Nothing
                                  work()
+                                 exError = mexAnswer
                              Catch ex As Exception
-                                 exError = ex
+                                 exError = If(mexAnswer, ex)
                              Finally
-                                 mqueAnswer.Clear()
+                                 mlstPending.Clear()
                                  done.Set()
                              End Try
                          End Sub)
@@ -54,32 +56,40 @@ Friend Module Ui
         Next
     End Sub
 
-    ''' <summary>The next modal box that opens is handed to answer (on the UI thread).</summary>
+    ''' <summary>
+    ''' The next modal box that opens is handed to answer (on the UI thread). Each answer has its
+    ''' own timer, so a box opened from inside an answer is answered by the next one queued. A
+    ''' failed answer closes its box and fails the Run.
+    ''' </summary>
     Public Sub Answer(ByVal answer As Action(Of Form))
-        mqueAnswer.Enqueue(answer)
-        If mtmr Is Nothing Then
-            mtmr = New Timer With {.Interval = 100}
-            AddHandler mtmr.Tick, AddressOf Tick
-            mtmr.Start()
-        End If
+        mlstPending.Add(answer)
+        Dim tmr As New Timer With {.Interval = 100}
+        AddHandler tmr.Tick,
+            Sub()
+                If Not mlstPending.Contains(answer) Then tmr.Dispose() : Exit Sub
+                If mlstPending(0) IsNot answer Then Exit Sub
+                Dim frm As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(
+                    Function(f) f.Modal AndAlso f.Visible AndAlso Not mlstAnswering.Contains(f))
+                If frm Is Nothing Then Exit Sub
+                tmr.Dispose()
+                mlstPending.RemoveAt(0)
+                mlstAnswering.Add(frm)
+                Dim fld = frm.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                Shown.Add(If(fld Is Nothing, frm.Text, CStr(fld.GetValue(frm))))
+                Try
+                    answer(frm)
+                Catch ex As Exception
+                    If mexAnswer Is Nothing Then mexAnswer = ex
+                    If frm.Visible Then frm.Close()
+                Finally
+                    mlstAnswering.Remove(frm)
+                End Try
+            End Sub
+        tmr.Start()
     End Sub
 
     ''' <summary>Closes the next modal box, noting its text.</summary>
     Public Sub Dismiss()
         Answer(Sub(f) f.Close())
-    End Sub
-
-    Private Sub Tick(sender As Object, e As EventArgs)
-        mlstSeen.RemoveAll(Function(f) Not f.Visible)
-        If mqueAnswer.Count = 0 Then Exit Sub
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If f.Modal AndAlso f.Visible AndAlso Not mlstSeen.Contains(f) Then
-                mlstSeen.Add(f)
-                Dim fld = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                Shown.Add(If(fld Is Nothing, f.Text, CStr(fld.GetValue(f))))
-                mqueAnswer.Dequeue()(f)
-                Exit For
-            End If
-        Next
     End Sub
 End Module
