@@ -93,4 +93,21 @@ Public Class MainScreenTests
                    frm.Close()
                End Sub)
     End Sub
+    <Fact>
+    Public Sub AspMode_HidesPrinterAndSettingsKey()
+        Ui.Run(Sub()
+                   Dim enc = Text.Encoding.GetEncoding("Shift_JIS")
+                   Dim strSaved As String = IO.File.ReadAllText(mstr初期設定, enc)
+                   Try
+                       IO.File.WriteAllText(mstr初期設定, strSaved.Replace("<XmlSYS_TYPE>0<", "<XmlSYS_TYPE>1<"), enc)
+                       Dim frm = OpenMain()
+                       Assert.False(frm.lblPrinter.Visible)
+                       Assert.False(frm.lblPrnTitle.Visible)
+                       Assert.False(frm.CntFP.mcntFPintF_FUNC(17))
+                       frm.Close()
+                   Finally
+                       IO.File.WriteAllText(mstr初期設定, strSaved, enc)
+                   End Try
+               End Sub)
+    End Sub
 End Class
