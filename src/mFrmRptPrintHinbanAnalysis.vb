@@ -1,3 +1,8 @@
+''' <summary>品番分析の帳票出力（表示・即印刷・ＰＤＦ）: RptLP2545HinbanAnalysis_Out on gdtbPrintHinbanAnalysis.</summary>
 Public Class mFrmRptPrintHinbanAnalysis
-    Inherits System.Windows.Forms.Form
+    Inherits mFrmRptPrint
+
+    Public Sub New()
+        MyBase.New(Function() New RptLP2545HinbanAnalysis_Out)
+    End Sub
 End Class

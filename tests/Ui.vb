@@ -68,7 +68,7 @@ Friend Module Ui
             Sub()
                 If Not mlstPending.Contains(answer) Then tmr.Dispose() : Exit Sub
                 If mlstPending(0) IsNot answer Then Exit Sub
-                Dim frm As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(
+                Dim frm As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(
                     Function(f) f.Modal AndAlso f.Visible AndAlso Not mlstAnswering.Contains(f))
                 If frm Is Nothing Then Exit Sub
                 tmr.Dispose()
