@@ -52,28 +52,15 @@ End Class
 '         F12 決定 → sub決定 後に閉じる、F1 戻る / Esc → そのまま閉じる。
 '******************************************************************************
 Public Class Frm自由選択
-    Inherits System.Windows.Forms.Form
+    Inherits Frmダイアログ
 
-    Friend WithEvents CntHP As New cntHaedPanel.cntHeadPanel
-    Friend WithEvents CntFP As New cntFkeyPanel.cntFkeyPanel
     Friend WithEvents lvw選択 As New ListView
 
     Private mstrTable As String
 
     Public Sub New(ByVal strTable As String)
+        MyBase.New(560)
         mstrTable = strTable
-
-        Me.Font = New Font("ＭＳ ゴシック", 12.0!)
-        Me.FormBorderStyle = FormBorderStyle.FixedDialog
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.MaximizeBox = False
-        Me.MinimizeBox = False
-        Me.ShowInTaskbar = False
-        Me.KeyPreview = True
-        Me.ClientSize = New Size(608, 560)
-
-        subInit_Panel(Me, CntHP, CntFP)
-        CntFP.Top = 460
 
         With lvw選択
             .Name = "lvw選択"
@@ -90,43 +77,11 @@ Public Class Frm自由選択
     End Sub
 
     '--------------------------------------------------------------------------
-    '   機能：ヘッドパネル（タイトルのみ）と Ｆキーパネル（F1 戻る、F12 決定）を
-    '         小さい画面幅に合わせて置く（マスタ検索・設定画面も使う）
-    '--------------------------------------------------------------------------
-    Friend Shared Sub subInit_Panel(ByVal frm As Form, ByVal cntHP As cntHaedPanel.cntHeadPanel, ByVal cntFP As cntFkeyPanel.cntFkeyPanel)
-        Dim sglScale As Single = CSng(frm.ClientSize.Width / cntFP.Width)
-
-        cntHP.Name = "CntHP"
-        cntHP.Scale(New SizeF(sglScale, 1.0!))
-        cntHP.Height = 48
-        cntFP.Name = "CntFP"
-        cntFP.Scale(New SizeF(sglScale, 1.0!))
-        cntFP.TabStop = False
-
-        With cntFP
-            .mcntFPintF_FUNC(1) = True
-            .mcntFPstrL_NAME(1) = "F1"
-            .mcntFPstrB_NAME(1) = "戻る"
-            .mcntFPcolBColor(1) = Color.LightCoral
-
-            .mcntFPintF_FUNC(12) = True
-            .mcntFPstrL_NAME(12) = "F12"
-            .mcntFPstrB_NAME(12) = "決定"
-            .mcntFPcolBColor(12) = Color.White
-            .cntsubFP_Disp(1)
-        End With
-        frm.Controls.Add(cntHP)
-        frm.Controls.Add(cntFP)
-    End Sub
-
-    '--------------------------------------------------------------------------
     '   機能：一覧を作成する（派生クラスが sub表示 から呼ぶ）
     '   引数：str名称 見出し、intS～intE コード範囲
     '--------------------------------------------------------------------------
     Protected Sub subList作成(ByVal str名称 As String, ByVal intS As Integer, ByVal intE As Integer)
-        Me.Text = str名称.Trim & "選択"
-        CntHP.mcntHP_NAME(0) = Me.Text
-        CntHP.mcntHP_Disp()
+        subTitle(str名称.Trim & "選択")
         lvw選択.Columns(1).Text = str名称.Trim
 
         lvw選択.BeginUpdate()
@@ -162,34 +117,10 @@ Public Class Frm自由選択
     Protected Overridable Sub sub表示()
     End Sub
 
-    '   機能：決定時の結果セット（派生クラスで実装）
-    Protected Overridable Sub sub決定()
-    End Sub
-
     Private Sub Frm自由選択_VisibleChanged(sender As Object, e As EventArgs) Handles MyBase.VisibleChanged
         If Me.Visible = False Then Exit Sub
         sub表示()
         lvw選択.Focus()
     End Sub
 
-    Private Sub Frm自由選択_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
-        Select Case e.KeyCode
-            Case Keys.F1 To Keys.F12
-                CntFP.cntFkey_Down_Chk(e.KeyCode - 111)
-            Case Keys.Escape
-                CntFP.cntFkey_Down_Chk(1)
-        End Select
-    End Sub
-
-    Private Sub CntFP_cntFkey_Down(ByVal intKey As Integer) Handles CntFP.cntFkey_Down
-        Select Case intKey
-            Case 1
-                '-------    戻る    -------
-                Me.DialogResult = DialogResult.Cancel
-            Case 12
-                '-------    決定    -------
-                sub決定()
-                Me.DialogResult = DialogResult.OK
-        End Select
-    End Sub
 End Class

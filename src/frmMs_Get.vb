@@ -6,7 +6,7 @@
 '   備考：条件 mblnInCond1_Flag / mblnInCond2_Flag は品番では使わない。
 '******************************************************************************
 Public Class frmMs_Get
-    Inherits System.Windows.Forms.Form
+    Inherits Frmダイアログ
 
     Public mintInMaster, mintInKaisya As Integer
     Public mblnInCond1_Flag, mblnInCond2_Flag As Boolean
@@ -15,22 +15,10 @@ Public Class frmMs_Get
     Public mblnOutFlag As Boolean
     Public mstrOutCD As String = ""
 
-    Friend WithEvents CntHP As New cntHaedPanel.cntHeadPanel
-    Friend WithEvents CntFP As New cntFkeyPanel.cntFkeyPanel
     Friend WithEvents lvwMaster As New ListView
 
     Public Sub New()
-        Me.Font = New Font("ＭＳ ゴシック", 12.0!)
-        Me.FormBorderStyle = FormBorderStyle.FixedDialog
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.MaximizeBox = False
-        Me.MinimizeBox = False
-        Me.ShowInTaskbar = False
-        Me.KeyPreview = True
-        Me.ClientSize = New Size(608, 560)
-
-        Frm自由選択.subInit_Panel(Me, CntHP, CntFP)
-        CntFP.Top = 460
+        MyBase.New(560)
 
         With lvwMaster
             .Name = "lvwMaster"
@@ -55,7 +43,7 @@ Public Class frmMs_Get
         mstrOutCD = ""
         lvwMaster.Items.Clear()
         If mintInMaster = 30 Then
-            Me.Text = "品番検索"
+            subTitle("品番検索")
             Dim cmd As New OracleClient.OracleCommand("SELECT HINBAN, NM FROM HINBAN WHERE KAISYA = :KAISYA ORDER BY HINBAN", mcnnMate)
             cmd.Parameters.AddWithValue("KAISYA", mintInKaisya)
             lvwMaster.BeginUpdate()
@@ -66,9 +54,6 @@ Public Class frmMs_Get
             End Using
             lvwMaster.EndUpdate()
         End If
-        CntHP.mcntHP_NAME(0) = Me.Text
-        CntHP.mcntHP_Disp()
-
         If lvwMaster.Items.Count > 0 Then
             lvwMaster.Items(0).Selected = True
             lvwMaster.Items(0).Focused = True
@@ -77,32 +62,17 @@ Public Class frmMs_Get
     End Sub
 
     Private Sub frmMs_Get_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
-        Select Case e.KeyCode
-            Case Keys.F1 To Keys.F12
-                CntFP.cntFkey_Down_Chk(e.KeyCode - 111)
-            Case Keys.Escape
-                CntFP.cntFkey_Down_Chk(1)
-            Case Keys.Enter
-                CntFP.cntFkey_Down_Chk(12)
-        End Select
+        If e.KeyCode = Keys.Enter Then CntFP.cntFkey_Down_Chk(12)
     End Sub
 
     Private Sub lvwMaster_DoubleClick(sender As Object, e As EventArgs) Handles lvwMaster.DoubleClick
         CntFP.cntFkey_Down_Chk(12)
     End Sub
 
-    Private Sub CntFP_cntFkey_Down(ByVal intKey As Integer) Handles CntFP.cntFkey_Down
-        Select Case intKey
-            Case 1
-                '-------    戻る    -------
-                mblnOutFlag = False
-                Me.DialogResult = DialogResult.Cancel
-            Case 12
-                '-------    決定（選択行がなければ何もしない）    -------
-                If lvwMaster.SelectedItems.Count = 0 Then Exit Sub
-                mstrOutCD = lvwMaster.SelectedItems(0).Text
-                mblnOutFlag = True
-                Me.DialogResult = DialogResult.OK
-        End Select
+    '   機能：選択行のコードを返す（選択行がなければ戻ると同じ）
+    Protected Overrides Sub sub決定()
+        If lvwMaster.SelectedItems.Count = 0 Then Exit Sub
+        mstrOutCD = lvwMaster.SelectedItems(0).Text
+        mblnOutFlag = True
     End Sub
 End Class
