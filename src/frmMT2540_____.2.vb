@@ -298,6 +298,7 @@ Public Class frmMT2540_店舗分析
                     If fnc対象データ取得() Then
                         Dim frmsub As New frmMT2540_品番分析
                         frmsub.ShowDialog()
+                        gHeaderTitle = "店舗分析"
                         frmsub = Nothing
                         Me.CntFP.cntsubFP_Disp(F終了)
                     End If

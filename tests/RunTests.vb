@@ -60,6 +60,10 @@ Public Class RunTests
                                      End Sub)
                            frm店舗.CntFP.cntFkey_Down_Chk(12)
                            Assert.True(frm店舗.Visible)
+                           ' Back from 品番分析, 店舗分析's outputs carry its own title again (F8, cancelled).
+                           Ui.Answer(Sub(dlg) dlg.Close())
+                           frm店舗.CntFP.cntFkey_Down_Chk(8)
+                           Assert.Equal("店舗分析_LP2545.csv", gobjCommDB.mstrCSV_Write_Name)
                            frm店舗.CntFP.cntFkey_Down_Chk(1)
                            blnClosed = Not frm店舗.Visible
                        End Sub)
