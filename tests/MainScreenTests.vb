@@ -13,6 +13,17 @@ Public Class MainScreenTests
         Return frm
     End Function
 
+    ''' <summary>Runs work with the settings file's text, then puts the file back as it was.</summary>
+    Private Shared Sub Keeping初期設定(ByVal work As Action(Of String))
+        Dim enc = Text.Encoding.GetEncoding("Shift_JIS")
+        Dim strSaved As String = IO.File.ReadAllText(mstr初期設定, enc)
+        Try
+            work(strSaved)
+        Finally
+            IO.File.WriteAllText(mstr初期設定, strSaved, enc)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Start_ShowsHeadPanelFromDatabaseAndWritesScreenDefinition()
         Ui.Run(Sub()
@@ -54,20 +65,17 @@ Public Class MainScreenTests
     <Fact>
     Public Sub Quit_WritesSettingsBack()
         Ui.Run(Sub()
-                   Dim enc = Text.Encoding.GetEncoding("Shift_JIS")
-                   Dim strSaved As String = IO.File.ReadAllText(mstr初期設定, enc)
-                   Try
-                       Dim frm = OpenMain()
-                       glngIni担当者 = 2
-                       gstrIniCSV_WRITE_PATHLast = "/tmp/lp2545-last"
-                       frm.CntFP.cntFkey_Down_Chk(1)
-                       Assert.True(frm.IsDisposed)
-                       Dim strNow As String = IO.File.ReadAllText(mstr初期設定, enc)
-                       Assert.Contains("<Xml担当者>00002</Xml担当者>", strNow)
-                       Assert.Contains("<XmlCSV_WRITE_PATHLast>/tmp/lp2545-last</XmlCSV_WRITE_PATHLast>", strNow)
-                   Finally
-                       IO.File.WriteAllText(mstr初期設定, strSaved, enc)
-                   End Try
+                   Keeping初期設定(
+                       Sub(strSaved)
+                           Dim frm = OpenMain()
+                           glngIni担当者 = 2
+                           gstrIniCSV_WRITE_PATHLast = "/tmp/lp2545-last"
+                           frm.CntFP.cntFkey_Down_Chk(1)
+                           Assert.True(frm.IsDisposed)
+                           Dim strNow As String = IO.File.ReadAllText(mstr初期設定, Text.Encoding.GetEncoding("Shift_JIS"))
+                           Assert.Contains("<Xml担当者>00002</Xml担当者>", strNow)
+                           Assert.Contains("<XmlCSV_WRITE_PATHLast>/tmp/lp2545-last</XmlCSV_WRITE_PATHLast>", strNow)
+                       End Sub)
                End Sub)
     End Sub
 
@@ -96,18 +104,15 @@ Public Class MainScreenTests
     <Fact>
     Public Sub AspMode_HidesPrinterAndSettingsKey()
         Ui.Run(Sub()
-                   Dim enc = Text.Encoding.GetEncoding("Shift_JIS")
-                   Dim strSaved As String = IO.File.ReadAllText(mstr初期設定, enc)
-                   Try
-                       IO.File.WriteAllText(mstr初期設定, strSaved.Replace("<XmlSYS_TYPE>0<", "<XmlSYS_TYPE>1<"), enc)
-                       Dim frm = OpenMain()
-                       Assert.False(frm.lblPrinter.Visible)
-                       Assert.False(frm.lblPrnTitle.Visible)
-                       Assert.False(frm.CntFP.mcntFPintF_FUNC(17))
-                       frm.Close()
-                   Finally
-                       IO.File.WriteAllText(mstr初期設定, strSaved, enc)
-                   End Try
+                   Keeping初期設定(
+                       Sub(strSaved)
+                           IO.File.WriteAllText(mstr初期設定, strSaved.Replace("<XmlSYS_TYPE>0<", "<XmlSYS_TYPE>1<"), Text.Encoding.GetEncoding("Shift_JIS"))
+                           Dim frm = OpenMain()
+                           Assert.False(frm.lblPrinter.Visible)
+                           Assert.False(frm.lblPrnTitle.Visible)
+                           Assert.False(frm.CntFP.mcntFPintF_FUNC(17))
+                           frm.Close()
+                       End Sub)
                End Sub)
     End Sub
 End Class

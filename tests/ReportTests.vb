@@ -19,7 +19,7 @@ Public Class ReportTests
     End Sub
 
     ''' <summary>F12 on the main screen (stock on 2026/12/15), then answer on the 店舗分析 screen, which it must close.</summary>
-    Private Shared Sub Run店舗分析(ByVal answer As Action(Of frmMT2540_店舗分析))
+    Friend Shared Sub Run店舗分析(ByVal answer As Action(Of frmMT2540_店舗分析))
         Dim frm = MainScreenTests.OpenMain()
         frm.txt在庫日付F.Text = "2026/12/15"
         Ui.Answer(Sub(f) answer(DirectCast(f, frmMT2540_店舗分析)))
