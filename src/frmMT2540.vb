@@ -99,6 +99,8 @@ Public Class frmMT2540
                 ' Catch and closes the screen.
                 mXml画面定義 = CType(serializer.Deserialize(objStreamReader), XmlData)
                 objStreamReader.Close()
+                ' A file without the printer element names no printer.
+                If mXml画面定義.Xmlプリンター Is Nothing Then mXml画面定義.Xmlプリンター = ""
 
                 subXml_to_項目Data()
 
@@ -744,6 +746,8 @@ Public Class frmMT2540
         mstrCommand = Command()
         'Ｘｍｌデータ内容を読込む
         Call subXml_画面定義_Read()
+        ' A definition file that could not be read has closed the screen.
+        If Me.IsDisposed Then Return
 
         gXmlプリンター = mXml画面定義.Xmlプリンター.Trim()
 
@@ -2264,9 +2268,16 @@ Public Class frmMT2540
             Next
 
         Catch ex As Exception
+            ' A list cut short by an error must not stand for all of them: none are returned,
+            ' and the error is shown (message 20 where the database can still give it).
+            strArray = {}
+            With gobjCommDB
+                .FncGET_MSG(20, 20)
+                MsgBox(.mstrMsg_1 & vbCrLf & ex.Message)
+            End With
         End Try
 
-        If dr.IsClosed = False Then
+        If Not dr Is Nothing AndAlso dr.IsClosed = False Then
             dr.Close()
         End If
 
@@ -2308,9 +2319,16 @@ Public Class frmMT2540
             Next
 
         Catch ex As Exception
+            ' A list cut short by an error must not stand for all of them: none are returned,
+            ' and the error is shown (message 20 where the database can still give it).
+            strArray = {}
+            With gobjCommDB
+                .FncGET_MSG(20, 20)
+                MsgBox(.mstrMsg_1 & vbCrLf & ex.Message)
+            End With
         End Try
 
-        If dr.IsClosed = False Then
+        If Not dr Is Nothing AndAlso dr.IsClosed = False Then
             dr.Close()
         End If
 
@@ -2352,9 +2370,16 @@ Public Class frmMT2540
             Next
 
         Catch ex As Exception
+            ' A list cut short by an error must not stand for all of them: none are returned,
+            ' and the error is shown (message 20 where the database can still give it).
+            strArray = {}
+            With gobjCommDB
+                .FncGET_MSG(20, 20)
+                MsgBox(.mstrMsg_1 & vbCrLf & ex.Message)
+            End With
         End Try
 
-        If dr.IsClosed = False Then
+        If Not dr Is Nothing AndAlso dr.IsClosed = False Then
             dr.Close()
         End If
 

@@ -56,6 +56,18 @@ Public Class MainScreenTests
                        Dim frm = OpenMain()
                        Assert.Equal({"画面定義ファイルが正しくありません。"}, Ui.Shown)
                        Assert.True(frm.IsDisposed OrElse Not frm.Visible)
+                       ' Not XML at all: the same message, and the start stops there.
+                       IO.File.WriteAllText(mstr画面定義, "not xml", enc)
+                       Ui.Dismiss()
+                       frm = OpenMain()
+                       Assert.Equal(2, Ui.Shown.Count)
+                       Assert.True(frm.IsDisposed OrElse Not frm.Visible)
+                       ' No printer element: the screen starts with the default printer.
+                       IO.File.WriteAllText(mstr画面定義, Text.RegularExpressions.Regex.Replace(strXml, "<Xmlプリンター[^>]*>[^<]*</Xmlプリンター>|<Xmlプリンター */>", ""), enc)
+                       frm = OpenMain()
+                       Assert.True(frm.Visible)
+                       Assert.Equal("", gstrPrinterNm)
+                       frm.Close()
                    End Sub)
         Finally
             IO.File.Delete(mstr画面定義)

@@ -116,6 +116,19 @@ Public Class RunTests
                    Ui.Dismiss()
                    frm.CntFP.cntFkey_Down_Chk(12)
                    Assert.Equal("該当するデータがありません。", Ui.Shown.Last())
+
+                   ' Connection lost: the all-stores / items / suppliers lists fail with their error
+                   ' (for the sales and the stock fetch), and no analysis screen opens.
+                   frm.CntFP.cntFkey_Down_Chk(3)
+                   mcnnMate.Close()
+                   Ui.Shown.Clear()
+                   For i As Integer = 1 To 6
+                       Ui.Dismiss()
+                   Next
+                   frm.CntFP.cntFkey_Down_Chk(12)
+                   Assert.Equal(6, Ui.Shown.Count)
+                   Assert.All(Ui.Shown, Sub(strMsg) Assert.Contains("not open", strMsg))
+                   Assert.False(Application.OpenForms.OfType(Of frmMT2540_店舗分析)().Any())
                    frm.Close()
                End Sub)
     End Sub
