@@ -1325,15 +1325,15 @@ Public Class frmMT2540_店舗分析
 
         ' This flush is needed for the last product group, because the row loop only flushes when
         ' the key changes. Three cases apply. If the store count (gintDispTenpoCnt - 1) is a
-        ' multiple of 10, including 0, pages are full and the total gets a new row on the
-        ' following page. If it is fewer than 10, the total was already built in
+        ' multiple of 10, including 0, pages are full and the total gets a new row on the page
+        ' after the last store page. If it is fewer than 10, the total was already built in
         ' subPrintTenpoAnalysis_Update. Otherwise, slot 10 of the group's last page is overwritten
         ' with the running total.
         If ((gintDispTenpoCnt - 1) Mod F全選択 = 0) Then
             mdrTotal = gdtbPrintTenpoAnalysis.NewRow
             mdrTotal("MAKER") = mintMaker
             mdrTotal("HINBAN") = mstrHinban
-            mdrTotal("PAGE") = gItemData.intPage + 1
+            mdrTotal("PAGE") = (gintDispTenpoCnt - 1) \ F全選択 + 1
             mdrTotal("TENPO10") = 99999
             mdrTotal("SEQ10") = 99999
             mdrTotal("URIAGE10") = mdecUriage
@@ -1404,7 +1404,7 @@ Public Class frmMT2540_店舗分析
                     mdrTotal = gdtbPrintTenpoAnalysis.NewRow
                     mdrTotal("MAKER") = mintMaker
                     mdrTotal("HINBAN") = mstrHinban
-                    mdrTotal("PAGE") = gItemData.intPage + 1
+                    mdrTotal("PAGE") = (gintDispTenpoCnt - 1) \ F全選択 + 1
                     mdrTotal("TENPO10") = 99999
                     mdrTotal("SEQ10") = 99999
                     mdrTotal("URIAGE10") = mdecUriage

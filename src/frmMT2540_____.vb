@@ -1630,11 +1630,8 @@ Public Class frmMT2540_品番分析
         Next
 
         ' Flushes the total of the last group after the loop, using the same two cases as the row
-        ' processing. gdtbMain must hold at least one row because the last row is read by index.
+        ' processing. The running total already holds the last row.
         If (gintDispTenpoCnt - 1) Mod 9 = 0 Then
-
-            mdecUriage = mdecUriage + CDec(gdtbMain.Rows.Item(gdtbMain.Rows.Count - 1).Item("URIAGE"))
-            mdecZaiko = mdecZaiko + CDec(gdtbMain.Rows.Item(gdtbMain.Rows.Count - 1).Item("ZAIKO"))
 
             mdrTotal = gdtbPrintHinbanAnalysis.NewRow
 
@@ -1642,7 +1639,7 @@ Public Class frmMT2540_品番分析
             mdrTotal("HINBAN") = mstrHinban
             mdrTotal("COLOR") = mstrColor
             mdrTotal("SIZE") = mstrSize
-            mdrTotal("PAGE") = gItemData.intPage + 1
+            mdrTotal("PAGE") = (gintDispTenpoCnt - 1) \ 9 + 1
             mdrTotal("TENPO9") = 99999
             mdrTotal("SEQ9") = 99999
             mdrTotal("URIAGE9") = mdecUriage
@@ -1742,7 +1739,7 @@ Public Class frmMT2540_品番分析
                     mdrTotal("HINBAN") = mstrHinban
                     mdrTotal("COLOR") = mstrColor
                     mdrTotal("SIZE") = mstrSize
-                    mdrTotal("PAGE") = gItemData.intPage + 1
+                    mdrTotal("PAGE") = (gintDispTenpoCnt - 1) \ 9 + 1
                     mdrTotal("TENPO9") = 99999
                     mdrTotal("SEQ9") = 99999
                     mdrTotal("URIAGE9") = mdecUriage

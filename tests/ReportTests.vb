@@ -18,12 +18,28 @@ Public Class ReportTests
         DirectCast(f.AcceptButton, Button).PerformClick()
     End Sub
 
-    ''' <summary>F12 on the main screen (stock on 2026/12/15), then answer on the 店舗分析 screen, which it must close.</summary>
-    Friend Shared Sub Run店舗分析(ByVal answer As Action(Of frmMT2540_店舗分析))
+    ''' <summary>
+    ''' F12 on the main screen (stock on 2026/12/15), then answer on the 店舗分析 screen, which it
+    ''' must close. Stores 104 to intLastStore are there for that run only, each holding one piece of
+    ''' every product from its first delivery.
+    ''' </summary>
+    Friend Shared Sub Run店舗分析(ByVal answer As Action(Of frmMT2540_店舗分析), Optional ByVal intLastStore As Integer = 103)
         Dim frm = MainScreenTests.OpenMain()
-        frm.txt在庫日付F.Text = "2026/12/15"
-        Ui.Answer(Sub(f) answer(DirectCast(f, frmMT2540_店舗分析)))
-        frm.CntFP.cntFkey_Down_Chk(12)
+        Dim Sql As Action(Of String) =
+            Sub(strSql)
+                Dim cmd As New OracleClient.OracleCommand(strSql, mcnnMate)
+                cmd.Parameters.AddWithValue("LAST", intLastStore)
+                cmd.ExecuteReader().Close()
+            End Sub
+        Sql("INSERT INTO tenpo SELECT 1, g, '店' || g FROM generate_series(104, :LAST) g;" &
+            " INSERT INTO sitzm SELECT 1, g, syokai, cd, 1 FROM syohn CROSS JOIN generate_series(104, :LAST) g")
+        Try
+            frm.txt在庫日付F.Text = "2026/12/15"
+            Ui.Answer(Sub(f) answer(DirectCast(f, frmMT2540_店舗分析)))
+            frm.CntFP.cntFkey_Down_Chk(12)
+        Finally
+            Sql("DELETE FROM sitzm WHERE tenpo BETWEEN 104 AND :LAST; DELETE FROM tenpo WHERE cd BETWEEN 104 AND :LAST")
+        End Try
         frm.Close()
     End Sub
 
@@ -88,6 +104,18 @@ Public Class ReportTests
                            Assert.True(frm店舗.Visible)
                            frm店舗.CntFP.cntFkey_Down_Chk(1)
                        End Sub)
+
+                   ' 20 stores fill two pages of slots; each 品番's 合計 stands alone on a third
+                   ' (A1001: 13 sold, 143 + 17 x 6 held).
+                   Run店舗分析(
+                       Sub(frm店舗)
+                           Preview(frm店舗.CntFP,
+                               Sub(frm)
+                                   Assert.Equal(3, frm.mrptReport.Document.Pages.Count)
+                                   Assert.Equal({"合計", "13", "245"}, Row(frm.mrptReport.Document.Pages(2), 0, "lblH10", "txtURIAGE10", "txtZAIKO10"))
+                               End Sub)
+                           frm店舗.CntFP.cntFkey_Down_Chk(1)
+                       End Sub, 120)
                End Sub)
     End Sub
 
@@ -127,6 +155,27 @@ Public Class ReportTests
                            frm店舗.CntFP.cntFkey_Down_Chk(12)
                            frm店舗.CntFP.cntFkey_Down_Chk(1)
                        End Sub)
+
+                   ' 18 stores fill two pages of slots; 合計 stands alone on a third. The last
+                   ' product (C3002 ネイビー M) sold 2 and holds 24 + 15.
+                   Run店舗分析(
+                       Sub(frm店舗)
+                           frm店舗.CntFP.cntFkey_Down_Chk(10)
+                           Ui.Answer(
+                               Sub(f)
+                                   Dim frm品番 = DirectCast(f, frmMT2540_品番分析)
+                                   Preview(frm品番.CntFP,
+                                       Sub(frm)
+                                           Dim doc = frm.mrptReport.Document
+                                           Assert.Equal(3, doc.Pages.Count)
+                                           Assert.Equal("合計", doc.Pages(2).TextsOf("lblH9")(0))
+                                           Assert.Equal({"2", "39"}, Row(doc.Pages(2), 23, "txtURIAGE9", "txtZAIKO9"))
+                                       End Sub)
+                                   frm品番.CntFP.cntFkey_Down_Chk(1)
+                               End Sub)
+                           frm店舗.CntFP.cntFkey_Down_Chk(12)
+                           frm店舗.CntFP.cntFkey_Down_Chk(1)
+                       End Sub, 118)
                End Sub)
     End Sub
 End Class
