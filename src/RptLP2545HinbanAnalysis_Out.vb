@@ -711,7 +711,7 @@ Public Class RptLP2545HinbanAnalysis_Out
 
         lbl5.Visible = True
         lbl5From.Visible = True
-        lbl5.Text = "仕入"
+        lbl5.Text = "アイテム"
         lbl5From.Text = "自由選択"
 
         lbl6.Visible = True

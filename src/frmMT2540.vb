@@ -1042,6 +1042,7 @@ Public Class frmMT2540
                     gdtbMainCopy = gdtbMain.Copy  ' データコピー
                     Dim frmMT店舗分析 As frmMT2540_店舗分析 = New frmMT2540_店舗分析
                     frmMT店舗分析.ShowDialog()
+                    frmMT店舗分析.Dispose()
                     frmMT店舗分析 = Nothing
 
                     CntFP.cntsubFP_Disp(1)
@@ -1062,6 +1063,7 @@ Public Class frmMT2540
 
                 Dim frmMT設定 As frmMT2540_設定 = New frmMT2540_設定
                 frmMT設定.ShowDialog()
+                frmMT設定.Dispose()
                 frmMT設定 = Nothing
 
 

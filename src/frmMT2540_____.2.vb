@@ -209,6 +209,7 @@ Public Class frmMT2540_店舗分析
                     ' F7.
                     gintPrintType = 1
                     frmPrintTenpoAnalysis.ShowDialog()
+                    frmPrintTenpoAnalysis.Dispose()
                     frmPrintTenpoAnalysis = Nothing
                     CntFP.cntsubFP_Disp(F終了)
                     ' The print table is released after use. Each run rebuilds it through
@@ -230,6 +231,7 @@ Public Class frmMT2540_店舗分析
                 If fncプリント対象データ取得() Then
                     gintPrintType = 2
                     frmPrintTenpoAnalysis.ShowDialog()
+                    frmPrintTenpoAnalysis.Dispose()
                     frmPrintTenpoAnalysis = Nothing
                     CntFP.cntsubFP_Disp(F終了)
                     gdtbPrintTenpoAnalysis = Nothing
@@ -251,6 +253,7 @@ Public Class frmMT2540_店舗分析
                         gintPrintType = 3
                         '閲覧ＰＧ起動(ＰＤＦ)
                         frmPrintTenpoAnalysis.ShowDialog()
+                        frmPrintTenpoAnalysis.Dispose()
                         frmPrintTenpoAnalysis = Nothing
                         CntFP.cntsubFP_Disp(F終了)
                         gdtbPrintTenpoAnalysis = Nothing
@@ -273,7 +276,7 @@ Public Class frmMT2540_店舗分析
                     gdtbPrintTenpoAnalysis = Nothing
                 End If
                 Me.Cursor = Cursors.Default
-                CntFP.mcntFPstrMsg = "ＣＳＶ書出し終了しました。"
+                CntFP.mcntFPstrMsg = gFrmプリント範囲.CntFP.mcntFPstrMsg
                 CntFP.cntsubFP_Disp(F印刷)
                 mblnDoubleAction = False  'ダブルアクション解除
             Case F表示
@@ -298,6 +301,7 @@ Public Class frmMT2540_店舗分析
                     If fnc対象データ取得() Then
                         Dim frmsub As New frmMT2540_品番分析
                         frmsub.ShowDialog()
+                        frmsub.Dispose()
                         gHeaderTitle = "店舗分析"
                         frmsub = Nothing
                         Me.CntFP.cntsubFP_Disp(F終了)

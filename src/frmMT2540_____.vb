@@ -220,6 +220,7 @@ Public Class frmMT2540_品番分析
 
                     frmRptAction888.ShowDialog()
 
+                    frmRptAction888.Dispose()
                     frmRptAction888 = Nothing
                     CntFP.cntsubFP_Disp(F終了)
                     ' The print table is released after each use and rebuilt on the next output
@@ -250,6 +251,7 @@ Public Class frmMT2540_品番分析
 
                     frmRptAction888.ShowDialog()
 
+                    frmRptAction888.Dispose()
                     frmRptAction888 = Nothing
                     Me.CntFP.cntsubFP_Disp(F終了)
                     gdtbPrintHinbanAnalysis = Nothing
@@ -283,6 +285,7 @@ Public Class frmMT2540_品番分析
 
                         frmRptAction888.ShowDialog()
 
+                        frmRptAction888.Dispose()
                         frmRptAction888 = Nothing
                         Me.CntFP.cntsubFP_Disp(F終了)
                         gdtbPrintHinbanAnalysis = Nothing
@@ -320,7 +323,7 @@ Public Class frmMT2540_品番分析
 
                 Me.Cursor = Cursors.Default
 
-                Me.CntFP.mcntFPstrMsg = "ＣＳＶ書出し終了しました。"
+                Me.CntFP.mcntFPstrMsg = gFrmプリント範囲.CntFP.mcntFPstrMsg
                 Me.CntFP.cntsubFP_Disp(F印刷)
 
                 mblnDoubleAction = False
@@ -1432,9 +1435,10 @@ Public Class frmMT2540_品番分析
                         drFind = gdtbColor.Rows.Find(objParams)
                         If Not drFind Is Nothing Then
 
-                            strItem = strItem & drFind("NM").ToString & ","
+                            strItem = strItem & drFind("NM").ToString
                         End If
                     End If
+                    strItem = strItem & ","
                 End If
 
                 If (gblnSizeNameType = True) Then
@@ -1445,9 +1449,10 @@ Public Class frmMT2540_品番分析
                         drFind = gdtbSize.Rows.Find(objParams)
                         If Not drFind Is Nothing Then
 
-                            strItem = strItem & drFind("NM").ToString & ","
+                            strItem = strItem & drFind("NM").ToString
                         End If
                     End If
+                    strItem = strItem & ","
                 End If
                 '*********************
 
