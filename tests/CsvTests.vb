@@ -1,4 +1,4 @@
-''' <summary>J18, J22: CSV from 店舗分析 and 品番分析 for the sample database, stock on 2026/12/15 (figures as in ReportTests).</summary>
+''' <summary>CSV from 店舗分析 and 品番分析 for the sample database, stock on 2026/12/15 (figures as in ReportTests).</summary>
 <Collection("UI")>
 Public Class CsvTests
     Private Shared ReadOnly mstrDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "lp2545-csv")

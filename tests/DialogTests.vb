@@ -1,4 +1,4 @@
-''' <summary>J3-J8, J10: the condition dialogs of frmMT2540 on the sample database.</summary>
+''' <summary>The condition dialogs of frmMT2540 on the sample database.</summary>
 <Collection("UI")>
 Public Class DialogTests
 

@@ -1,4 +1,4 @@
-''' <summary>J1 start, J2 conditions, J11 quit: frmMT2540 on the sample database.</summary>
+''' <summary>Start, conditions and quit: frmMT2540 on the sample database.</summary>
 <Collection("UI")>
 Public Class MainScreenTests
     Private Shared ReadOnly mstrIni As String = IO.Path.Combine(Application.StartupPath, "INI")

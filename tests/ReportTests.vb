@@ -1,5 +1,5 @@
 ''' <summary>
-''' J15-J17, J19-J21: the reports of 店舗分析 and 品番分析 through their F5 / F6 / F7 keys, on the
+''' The reports of 店舗分析 and 品番分析 through their F5 / F6 / F7 keys, on the
 ''' sample database (db/sample.sql). By hand from the sample: 6 品番 (printed by maker: A1001,
 ''' A1002, C3001, B2001, B2002, C3002) with 24 colour/size products, 3 stores plus 合計. A1001
 ''' sold 6 at 本店, 5 at 駅前店, 2 at 郊外店 (13) and holds 52, 55, 36 (143) on 2026/12/15; of it

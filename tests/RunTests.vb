@@ -1,8 +1,8 @@
 ''' <summary>
-''' J9, J12-J14, J23: F12 on frmMT2540 against the sample database (db/sample.sql). Figures by
-''' hand from the sample: every product gets 10 pieces at 101 and 102 and 6 at 103 on its first
-''' delivery; A1001 (6 products) sold 6 at 本店 (101), 5 at 駅前店 (102), 2 at 郊外店 (103), and 2
-''' of A1001 white S went from 101 to 103 on 2026/02/01.
+''' F12 on frmMT2540 and the 店舗分析 / 品番分析 screens it opens, against the sample database
+''' (db/sample.sql). Figures by hand from the sample: every product gets 10 pieces at 101 and 102
+''' and 6 at 103 on its first delivery; A1001 (6 products) sold 6 at 本店 (101), 5 at 駅前店
+''' (102), 2 at 郊外店 (103), and 2 of A1001 white S went from 101 to 103 on 2026/02/01.
 ''' </summary>
 <Collection("UI")>
 Public Class RunTests
