@@ -576,10 +576,9 @@ Public Class frmMT2540_店舗分析
         intPages = 0
         ReDim obj(2)
         intCol = 0
-        ' Ten stores go on each printed page, and the constant for the F10 key doubles as that
-        ' page width, so renumbering the key changes the paging. gintDispTenpoCnt counts the total
-        ' column as its last entry. For example, 23 entries give Ceiling(2.3) = 3 pages.
-        intPages = CInt(Math.Ceiling(gintDispTenpoCnt / F全選択))  ' F全選択で切上げ全選択以上の場合
+        ' Ten stores go on each printed page. gintDispTenpoCnt counts the total column as its
+        ' last entry. For example, 23 entries give Ceiling(2.3) = 3 pages.
+        intPages = CInt(Math.Ceiling(gintDispTenpoCnt / 10))
         gintBasicPageCnt = intPages
         For i = 0 To gdtbTenpoAnalysis.Rows.Count - 1
             DR = gdtbTenpoAnalysis.Rows(i)
@@ -597,16 +596,16 @@ Public Class frmMT2540_店舗分析
                     DRNew("PAGE") = intPage
                     ' Slot n of page p holds seq (p - 1) * 10 + n. For example, page 2 holds seq
                     ' 11 through 20.
-                    DRNew("SEQ1") = intPage * F全選択 - 9
-                    DRNew("SEQ2") = intPage * F全選択 - 8
-                    DRNew("SEQ3") = intPage * F全選択 - 7
-                    DRNew("SEQ4") = intPage * F全選択 - 6
-                    DRNew("SEQ5") = intPage * F全選択 - 5
-                    DRNew("SEQ6") = intPage * F全選択 - 4
-                    DRNew("SEQ7") = intPage * F全選択 - 3
-                    DRNew("SEQ8") = intPage * F全選択 - 2
-                    DRNew("SEQ9") = intPage * F全選択 - 1
-                    DRNew("SEQ10") = intPage * F全選択
+                    DRNew("SEQ1") = intPage * 10 - 9
+                    DRNew("SEQ2") = intPage * 10 - 8
+                    DRNew("SEQ3") = intPage * 10 - 7
+                    DRNew("SEQ4") = intPage * 10 - 6
+                    DRNew("SEQ5") = intPage * 10 - 5
+                    DRNew("SEQ6") = intPage * 10 - 4
+                    DRNew("SEQ7") = intPage * 10 - 3
+                    DRNew("SEQ8") = intPage * 10 - 2
+                    DRNew("SEQ9") = intPage * 10 - 1
+                    DRNew("SEQ10") = intPage * 10
                     gdtbPrintTenpoAnalysis.Rows.Add(DRNew)
                 End If
             Next
@@ -649,16 +648,16 @@ Public Class frmMT2540_店舗分析
                     DRNew("MAKER") = 999999999
                     DRNew("HINBAN") = "zzzzzzzzzzzzzzz" & i
                     DRNew("PAGE") = intPage
-                    DRNew("SEQ1") = intPage * F全選択 - 9
-                    DRNew("SEQ2") = intPage * F全選択 - 8
-                    DRNew("SEQ3") = intPage * F全選択 - 7
-                    DRNew("SEQ4") = intPage * F全選択 - 6
-                    DRNew("SEQ5") = intPage * F全選択 - 5
-                    DRNew("SEQ6") = intPage * F全選択 - 4
-                    DRNew("SEQ7") = intPage * F全選択 - 3
-                    DRNew("SEQ8") = intPage * F全選択 - 2
-                    DRNew("SEQ9") = intPage * F全選択 - 1
-                    DRNew("SEQ10") = intPage * F全選択
+                    DRNew("SEQ1") = intPage * 10 - 9
+                    DRNew("SEQ2") = intPage * 10 - 8
+                    DRNew("SEQ3") = intPage * 10 - 7
+                    DRNew("SEQ4") = intPage * 10 - 6
+                    DRNew("SEQ5") = intPage * 10 - 5
+                    DRNew("SEQ6") = intPage * 10 - 4
+                    DRNew("SEQ7") = intPage * 10 - 3
+                    DRNew("SEQ8") = intPage * 10 - 2
+                    DRNew("SEQ9") = intPage * 10 - 1
+                    DRNew("SEQ10") = intPage * 10
                     gdtbPrintTenpoAnalysis.Rows.Add(DRNew)
                 End If
             Next
@@ -709,7 +708,7 @@ Public Class frmMT2540_店舗分析
                     ' rows below.
                     If CInt(DRNew("TENPO10")) = 99999 Then
                         If intPages <> intPage Then
-                            DRNew("SEQ10") = intPage * F全選択
+                            DRNew("SEQ10") = intPage * 10
                         End If
                     End If
                 Else
@@ -718,16 +717,16 @@ Public Class frmMT2540_店舗分析
                     DRNew("HINBAN") = CStr(DR("HINBAN"))
                     DRNew("PAGE") = intPage
                     DRNew("PRINT_ORDER") = j
-                    DRNew("SEQ1") = intPage * F全選択 - 9
-                    DRNew("SEQ2") = intPage * F全選択 - 8
-                    DRNew("SEQ3") = intPage * F全選択 - 7
-                    DRNew("SEQ4") = intPage * F全選択 - 6
-                    DRNew("SEQ5") = intPage * F全選択 - 5
-                    DRNew("SEQ6") = intPage * F全選択 - 4
-                    DRNew("SEQ7") = intPage * F全選択 - 3
-                    DRNew("SEQ8") = intPage * F全選択 - 2
-                    DRNew("SEQ9") = intPage * F全選択 - 1
-                    DRNew("SEQ10") = intPage * F全選択
+                    DRNew("SEQ1") = intPage * 10 - 9
+                    DRNew("SEQ2") = intPage * 10 - 8
+                    DRNew("SEQ3") = intPage * 10 - 7
+                    DRNew("SEQ4") = intPage * 10 - 6
+                    DRNew("SEQ5") = intPage * 10 - 5
+                    DRNew("SEQ6") = intPage * 10 - 4
+                    DRNew("SEQ7") = intPage * 10 - 3
+                    DRNew("SEQ8") = intPage * 10 - 2
+                    DRNew("SEQ9") = intPage * 10 - 1
+                    DRNew("SEQ10") = intPage * 10
                     gdtbPrintTenpoAnalysis.Rows.Add(DRNew)
                 End If
                 ' Every 17th row either moves to the next page of the same block (intSeq goes back
@@ -751,7 +750,7 @@ Public Class frmMT2540_店舗分析
             ' Every row on the last page has SEQ10 = intPages * 10. For example, with 3 pages,
             ' rows whose SEQ10 is 30 become 99999, so slot 10 of the last page is the total slot.
             ' Padding rows are included.
-            If CInt(DRNew("SEQ10")) = intPages * F全選択 Then
+            If CInt(DRNew("SEQ10")) = intPages * 10 Then
                 DRNew("SEQ10") = 99999
             End If
         Next
@@ -1333,18 +1332,18 @@ Public Class frmMT2540_店舗分析
         ' after the last store page. If it is fewer than 10, the total was already built in
         ' subPrintTenpoAnalysis_Update. Otherwise, slot 10 of the group's last page is overwritten
         ' with the running total.
-        If ((gintDispTenpoCnt - 1) Mod F全選択 = 0) Then
+        If ((gintDispTenpoCnt - 1) Mod 10 = 0) Then
             mdrTotal = gdtbPrintTenpoAnalysis.NewRow
             mdrTotal("MAKER") = mintMaker
             mdrTotal("HINBAN") = mstrHinban
-            mdrTotal("PAGE") = (gintDispTenpoCnt - 1) \ F全選択 + 1
+            mdrTotal("PAGE") = (gintDispTenpoCnt - 1) \ 10 + 1
             mdrTotal("TENPO10") = 99999
             mdrTotal("SEQ10") = 99999
             mdrTotal("URIAGE10") = mdecUriage
             mdrTotal("ZAIKO10") = mdecZaiko
             gdtbPrintTenpoAnalysis.Rows.Add(mdrTotal)
         Else
-            If gintDispTenpoCnt - 1 > F全選択 Then
+            If gintDispTenpoCnt - 1 > 10 Then
                 obj(0) = mintMaker
                 obj(1) = mstrHinban
                 obj(2) = mintPage
@@ -1373,9 +1372,9 @@ Public Class frmMT2540_店舗分析
         ' Page = Ceiling(SEQ / 10). For example, SEQ 23 falls in 21-30 and gives page 3. The loop
         ' always runs to 10000. A SEQ outside 1-10000 leaves gItemData.intPage at the previous
         ' row's value.
-        For i = 1 To 10000 Step F全選択
+        For i = 1 To 10000 Step 10
             intPage = intPage + 1
-            If CInt(dROW("SEQ")) >= i And CInt(dROW("SEQ")) <= i + F全選択 - 1 Then
+            If CInt(dROW("SEQ")) >= i And CInt(dROW("SEQ")) <= i + 10 - 1 Then
                 gItemData.intPage = intPage
             End If
         Next
@@ -1404,11 +1403,11 @@ Public Class frmMT2540_店舗分析
             Else
                 ' Same three-way placement of the finished group's total as after the loop. It
                 ' must run before the running totals are reset for the new group below.
-                If ((gintDispTenpoCnt - 1) Mod F全選択 = 0) Then
+                If ((gintDispTenpoCnt - 1) Mod 10 = 0) Then
                     mdrTotal = gdtbPrintTenpoAnalysis.NewRow
                     mdrTotal("MAKER") = mintMaker
                     mdrTotal("HINBAN") = mstrHinban
-                    mdrTotal("PAGE") = (gintDispTenpoCnt - 1) \ F全選択 + 1
+                    mdrTotal("PAGE") = (gintDispTenpoCnt - 1) \ 10 + 1
                     mdrTotal("TENPO10") = 99999
                     mdrTotal("SEQ10") = 99999
                     mdrTotal("URIAGE10") = mdecUriage
@@ -1452,16 +1451,16 @@ Public Class frmMT2540_店舗分析
         DR0("MAKER") = gItemData.intMaker
         DR0("HINBAN") = gItemData.strHinban
         DR0("PAGE") = gItemData.intPage
-        DR0("SEQ1") = gItemData.intPage * F全選択 - 9
-        DR0("SEQ2") = gItemData.intPage * F全選択 - 8
-        DR0("SEQ3") = gItemData.intPage * F全選択 - 7
-        DR0("SEQ4") = gItemData.intPage * F全選択 - 6
-        DR0("SEQ5") = gItemData.intPage * F全選択 - 5
-        DR0("SEQ6") = gItemData.intPage * F全選択 - 4
-        DR0("SEQ7") = gItemData.intPage * F全選択 - 3
-        DR0("SEQ8") = gItemData.intPage * F全選択 - 2
-        DR0("SEQ9") = gItemData.intPage * F全選択 - 1
-        DR0("SEQ10") = gItemData.intPage * F全選択
+        DR0("SEQ1") = gItemData.intPage * 10 - 9
+        DR0("SEQ2") = gItemData.intPage * 10 - 8
+        DR0("SEQ3") = gItemData.intPage * 10 - 7
+        DR0("SEQ4") = gItemData.intPage * 10 - 6
+        DR0("SEQ5") = gItemData.intPage * 10 - 5
+        DR0("SEQ6") = gItemData.intPage * 10 - 4
+        DR0("SEQ7") = gItemData.intPage * 10 - 3
+        DR0("SEQ8") = gItemData.intPage * 10 - 2
+        DR0("SEQ9") = gItemData.intPage * 10 - 1
+        DR0("SEQ10") = gItemData.intPage * 10
 
         subPrintTenpoAnalysis_Update(DR0, drow)
         gdtbPrintTenpoAnalysis.Rows.Add(DR0)
@@ -1472,8 +1471,8 @@ Public Class frmMT2540_店舗分析
 
         ' With fewer than 10 stores everything fits on page 1. Slot 10 of that page is then the
         ' total, and each row adds into it directly.
-        If (gintDispTenpoCnt - 1 < F全選択) Then
-            If ((gintDispTenpoCnt - 1) Mod F全選択 <> 0) Then
+        If (gintDispTenpoCnt - 1 < 10) Then
+            If ((gintDispTenpoCnt - 1) Mod 10 <> 0) Then
                 If ((gItemData.intPage - 1) = 0) Then
                     rowFind("TENPO10") = 99999
                     rowFind("SEQ10") = 99999
@@ -1485,7 +1484,7 @@ Public Class frmMT2540_店舗分析
         ' Slot = SEQ Mod 10, and 0 maps to slot 10. For example, SEQ 20 goes to slot 10 of page 2
         ' and SEQ 21 goes to slot 1 of page 3. Amounts add onto the slot, so duplicate source rows
         ' for one store sum.
-        Select Case CInt(dRow("SEQ")) Mod F全選択
+        Select Case CInt(dRow("SEQ")) Mod 10
             Case 0
                 rowFind("TENPO10") = gItemData.intTenpo
                 rowFind("URIAGE10") = CDec(rowFind("URIAGE10")) + CDec(dRow("URIAGE"))
