@@ -192,7 +192,7 @@ Public Class frmMT2540_品番分析
         Me.Cursor = Cursors.WaitCursor
 
         ' A new report form is created on every key press. Only F5, F6 and F7 show it.
-        Dim frmRptAction888 As New mFrmRptPrintHinbanAnalysis
+        Dim frmPrintHinbanAnalysis As New mFrmRptPrintHinbanAnalysis
 
         Select Case e
             Case F終了
@@ -218,10 +218,10 @@ Public Class frmMT2540_品番分析
                     ' F7.
                     gintPrintType = 1
 
-                    frmRptAction888.ShowDialog()
+                    frmPrintHinbanAnalysis.ShowDialog()
 
-                    frmRptAction888.Dispose()
-                    frmRptAction888 = Nothing
+                    frmPrintHinbanAnalysis.Dispose()
+                    frmPrintHinbanAnalysis = Nothing
                     CntFP.cntsubFP_Disp(F終了)
                     ' The print table is released after each use and rebuilt on the next output
                     ' key.
@@ -249,10 +249,10 @@ Public Class frmMT2540_品番分析
 
                     gintPrintType = 2
 
-                    frmRptAction888.ShowDialog()
+                    frmPrintHinbanAnalysis.ShowDialog()
 
-                    frmRptAction888.Dispose()
-                    frmRptAction888 = Nothing
+                    frmPrintHinbanAnalysis.Dispose()
+                    frmPrintHinbanAnalysis = Nothing
                     Me.CntFP.cntsubFP_Disp(F終了)
                     gdtbPrintHinbanAnalysis = Nothing
                 End If
@@ -283,10 +283,10 @@ Public Class frmMT2540_品番分析
 
                         gintPrintType = 3
 
-                        frmRptAction888.ShowDialog()
+                        frmPrintHinbanAnalysis.ShowDialog()
 
-                        frmRptAction888.Dispose()
-                        frmRptAction888 = Nothing
+                        frmPrintHinbanAnalysis.Dispose()
+                        frmPrintHinbanAnalysis = Nothing
                         Me.CntFP.cntsubFP_Disp(F終了)
                         gdtbPrintHinbanAnalysis = Nothing
 
@@ -342,8 +342,6 @@ Public Class frmMT2540_品番分析
         Me.mrs明細.Focus()
 
         Me.Cursor = Cursors.Default
-
-        e = 0
     End Sub
 
     ''' <summary>
@@ -357,10 +355,8 @@ Public Class frmMT2540_品番分析
         Dim drHINBAN As DataRow = gdtbHinbanAnalysis.Rows(0)
 
         Dim intLayerNO As Integer
-        Dim intLoop As Integer
         Dim objParams(0) As Object
         Dim drFind As DataRow
-        Dim strKey As String = ""
 
         Dim strUriage As String
         Dim strZaiko As String
@@ -377,7 +373,7 @@ Public Class frmMT2540_品番分析
             .ColumnHeaders.SetRowHeight(0, 20)
             .ColumnHeaders.SetRowHeight(1, 20)
 
-            Dim Col_flg As Integer = 0
+            Dim intCol As Integer = 0
 
             'セルに値をセット
             .ColumnHeaders.MaxColumns = 3
@@ -388,62 +384,61 @@ Public Class frmMT2540_品番分析
 
                 ' The pair for layer n starts at column 3 + 2(n - 1). For example, with 3 layers
                 ' the columns are 3–4, 5–6 and 7–8, and MaxColumns ends at 9.
-                Col_flg = .ColumnHeaders.MaxColumns
+                intCol = .ColumnHeaders.MaxColumns
                 .ColumnHeaders.MaxColumns = .ColumnHeaders.MaxColumns + 2
 
-                .ColumnHeaders(Col_flg, 0, Col_flg + 1, 1).BackColor = Color.RoyalBlue
+                .ColumnHeaders(intCol, 0, intCol + 1, 1).BackColor = Color.RoyalBlue
 
-                .ColumnHeaders(Col_flg - 2, 0, Col_flg + 1, 1).ForeColor = Color.White
-                .ColumnHeaders(Col_flg, 0, Col_flg + 1, 1).Font = New Font("ＭＳ ゴシック", 10)
+                .ColumnHeaders(intCol - 2, 0, intCol + 1, 1).ForeColor = Color.White
+                .ColumnHeaders(intCol, 0, intCol + 1, 1).Font = New Font("ＭＳ ゴシック", 10)
 
                 .ColumnHeaders.Merge(New GrapeCity.Win.ElTabelle.TRange(0, 0, 0, 1))
-                .ColumnHeaders.Merge(New GrapeCity.Win.ElTabelle.TRange(Col_flg, 0, Col_flg + 1, 0))
+                .ColumnHeaders.Merge(New GrapeCity.Win.ElTabelle.TRange(intCol, 0, intCol + 1, 0))
 
-                strKey = "TENPO" & intLayerNO
                 ' The last layer is always the total, so gintDispTenpoCnt counts the stores plus
                 ' one.
                 If gintDispTenpoCnt = intLayerNO Then
-                    .ColumnHeaders(Col_flg, 0).Caption = "合計"
+                    .ColumnHeaders(intCol, 0).Caption = "合計"
                 Else
                     objParams(0) = intLayerNO
                     drFind = gdtbDispTenpo.Rows.Find(objParams)
                     ' A layer number missing from gdtbDispTenpo leaves its caption blank.
                     If Not drFind Is Nothing Then
-                        .ColumnHeaders(Col_flg, 0).Caption = gFnc店舗名称取得(drFind("TENPO"))
+                        .ColumnHeaders(intCol, 0).Caption = gFnc店舗名称取得(drFind("TENPO"))
                     End If
                 End If
 
                 If intLayerNO = 1 Then
-                    .ColumnHeaders(Col_flg - 2, 0).Caption = "店舗"
-                    .ColumnHeaders(Col_flg - 2, 1).Caption = "カラー"
-                    .ColumnHeaders(Col_flg - 1, 1).Caption = "サイズ"
+                    .ColumnHeaders(intCol - 2, 0).Caption = "店舗"
+                    .ColumnHeaders(intCol - 2, 1).Caption = "カラー"
+                    .ColumnHeaders(intCol - 1, 1).Caption = "サイズ"
                 End If
 
-                .ColumnHeaders(Col_flg, 1).Caption = "売上"
-                .ColumnHeaders(Col_flg + 1, 1).Caption = "在庫"
+                .ColumnHeaders(intCol, 1).Caption = "売上"
+                .ColumnHeaders(intCol + 1, 1).Caption = "在庫"
 
-                .ColumnHeaders.SetColumnWidth(Col_flg - 2, 70)
-                .ColumnHeaders.SetColumnWidth(Col_flg - 1, 70)
-                .ColumnHeaders.SetColumnWidth(Col_flg, 70)
-                .ColumnHeaders.SetColumnWidth(Col_flg + 1, 70)
+                .ColumnHeaders.SetColumnWidth(intCol - 2, 70)
+                .ColumnHeaders.SetColumnWidth(intCol - 1, 70)
+                .ColumnHeaders.SetColumnWidth(intCol, 70)
+                .ColumnHeaders.SetColumnWidth(intCol + 1, 70)
 
-                .Cells.Merge(New GrapeCity.Win.ElTabelle.TRange(Col_flg, 0, Col_flg, 1))
-                .Cells.Merge(New GrapeCity.Win.ElTabelle.TRange(Col_flg + 1, 0, Col_flg + 1, 1))
+                .Cells.Merge(New GrapeCity.Win.ElTabelle.TRange(intCol, 0, intCol, 1))
+                .Cells.Merge(New GrapeCity.Win.ElTabelle.TRange(intCol + 1, 0, intCol + 1, 1))
 
                 ' These keys must match the URIAGEn and ZAIKOn column names of gdtbHinbanAnalysis,
                 ' which the data fill reads by the same names.
-                .Cells(Col_flg, 0).Key = strUriage
-                .Cells(Col_flg + 1, 0).Key = strZaiko
+                .Cells(intCol, 0).Key = strUriage
+                .Cells(intCol + 1, 0).Key = strZaiko
 
-                .Cells(Col_flg, 0, Col_flg + 1, 0).AlignHorizontal = GrapeCity.Win.ElTabelle.AlignHorizontal.Right
-                .Cells(Col_flg, 0, Col_flg + 1, 0).Font = New Font("ＭＳ ゴシック", 10)
+                .Cells(intCol, 0, intCol + 1, 0).AlignHorizontal = GrapeCity.Win.ElTabelle.AlignHorizontal.Right
+                .Cells(intCol, 0, intCol + 1, 0).Font = New Font("ＭＳ ゴシック", 10)
 
                 ' Cells are disabled so figures cannot be edited. The disabled fore colour keeps
                 ' the text readable, with sales shown in blue.
-                .Cells(Col_flg, 0, Col_flg + 1, 0).Enabled = False
-                .Cells(Col_flg, 0, Col_flg + 1, 0).DisabledForeColor = SystemColors.ControlText
+                .Cells(intCol, 0, intCol + 1, 0).Enabled = False
+                .Cells(intCol, 0, intCol + 1, 0).DisabledForeColor = SystemColors.ControlText
 
-                .Cells(Col_flg, 0).DisabledForeColor = Color.Blue
+                .Cells(intCol, 0).DisabledForeColor = Color.Blue
 
                 .Cells(0, 0, 2, 1).Enabled = False
                 .Cells(0, 0, 2, 1).DisabledForeColor = SystemColors.ControlText
@@ -465,9 +460,7 @@ Public Class frmMT2540_品番分析
     Private Sub subMrs明細_Date_set()
         Dim blnInitFlg As Boolean = False
         Dim intLayerNO As Integer
-        Dim intRow As Integer
         Dim Maker1 As Integer = 0
-        Dim intLoop As Integer
         Dim objParams(0) As Object
         Dim drFind As DataRow
         Dim drMain1 As DataRow
@@ -614,24 +607,17 @@ Public Class frmMT2540_品番分析
 
     Private Function fncプリント対象データ取得() As Boolean
 
-        Dim blnInitFlg As Boolean = False
-        Dim intPage As Integer
-        Dim strSQL As String = ""
-        Dim intSeq As Integer = 0
         Dim dRow As DataRow
-        Dim dRow333 As DataRow
 
         Dim DataView1 As DataView
         Dim DataView2 As DataView
         Dim rowView As DataRowView
-        Dim intPageCount As Integer = 0
         Dim intLoop As Integer = 0
         Dim intLoop2 As Integer = 0
         Dim intPrdCNt As Integer = 0
         Dim intLoopPrd As Integer = 0
         Dim TempDataTable As DataTable
         Dim TempDataTable2 As DataTable
-        Dim objPrimaryKey(4) As Object
 
         Dim drFind As DataRow
 
@@ -687,8 +673,6 @@ Public Class frmMT2540_品番分析
         gdtbMain = TempDataTable
 
         Call subdtbMain_To_dtbPrintHinbanAnalysis_Syori()
-
-        Dim intTenpoCnt As Integer = 0
 
         Dim multiPageCnt As Integer = 0
         Dim drow2 As DataRow
@@ -832,10 +816,8 @@ Public Class frmMT2540_品番分析
         '*************************
 
         Dim intPrint As Integer = 0
-        Dim intSUM111 As Integer = 0
 
         intPrint = 0
-        intSUM111 = 0
 
         For intLoopPrd = 1 To intPrdCNt
             ' Filler rows are also appended to gdtbHinbanAnalysis, after the grid was filled in
@@ -851,13 +833,13 @@ Public Class frmMT2540_品番分析
             gdtbHinbanAnalysis.Rows.Add(drow2)
         Next
 
-        Dim intPage2 As Integer = 0
-        Dim intPageArray As Integer = 0
-        Dim intPageTop As Integer = 0
+        Dim intRow As Integer = 0
+        Dim intPage As Integer = 0
+        Dim intRowTop As Integer = 0
 
-        intPage2 = 0
-        intPageArray = 1
-        intPageTop = 0
+        intRow = 0
+        intPage = 1
+        intRowTop = 0
 
         ' After padding, a non-empty table has at least 39 rows here, so this branch skips only an
         ' empty table.
@@ -865,7 +847,7 @@ Public Class frmMT2540_品番分析
         Else
 
             While intPrint < gdtbPrintHinbanAnalysis.Rows.Count
-                dRow = gdtbHinbanAnalysis.Rows(intPage2)
+                dRow = gdtbHinbanAnalysis.Rows(intRow)
                 'CIntの追加
                 intPrint = intPrint + 1
                 objKey(0) = CInt(dRow("MAKER"))
@@ -873,7 +855,7 @@ Public Class frmMT2540_品番分析
                 objKey(2) = CStr(dRow("COLOR"))
                 objKey(3) = CStr(dRow("SIZE"))
                 'objkeyにintprintをセットしてしまっていたので修正
-                objKey(4) = intPageArray
+                objKey(4) = intPage
 
                 drFind = gdtbPrintHinbanAnalysis.Rows.Find(objKey)
 
@@ -884,18 +866,18 @@ Public Class frmMT2540_品番分析
                     drow2("HINBAN") = CStr(dRow("HINBAN"))
                     drow2("COLOR") = CStr(dRow("COLOR"))
                     drow2("SIZE") = CStr(dRow("SIZE"))
-                    drow2("PAGE") = intPageArray
+                    drow2("PAGE") = intPage
                     'ワリチェンキー 2011/10/24
                     drow2("PRINT_ORDER") = intPrint
-                    drow2("SEQ1") = intPageArray * 9 - 8
-                    drow2("SEQ2") = intPageArray * 9 - 7
-                    drow2("SEQ3") = intPageArray * 9 - 6
-                    drow2("SEQ4") = intPageArray * 9 - 5
-                    drow2("SEQ5") = intPageArray * 9 - 4
-                    drow2("SEQ6") = intPageArray * 9 - 3
-                    drow2("SEQ7") = intPageArray * 9 - 2
-                    drow2("SEQ8") = intPageArray * 9 - 1
-                    drow2("SEQ9") = intPageArray * 9
+                    drow2("SEQ1") = intPage * 9 - 8
+                    drow2("SEQ2") = intPage * 9 - 7
+                    drow2("SEQ3") = intPage * 9 - 6
+                    drow2("SEQ4") = intPage * 9 - 5
+                    drow2("SEQ5") = intPage * 9 - 4
+                    drow2("SEQ6") = intPage * 9 - 3
+                    drow2("SEQ7") = intPage * 9 - 2
+                    drow2("SEQ8") = intPage * 9 - 1
+                    drow2("SEQ9") = intPage * 9
 
                     gdtbPrintHinbanAnalysis.Rows.Add(drow2)
                 Else
@@ -905,9 +887,9 @@ Public Class frmMT2540_品番分析
                     ' 99999 in TENPO9 marks slot 9 as the total. On pages other than the last,
                     ' SEQ9 is set back to the slot's ordinary number.
                     If CInt(drFind("TENPO9")) = 99999 Then
-                        If multiPageCnt = intPageArray Then
+                        If multiPageCnt = intPage Then
                         Else
-                            drFind("SEQ9") = intPageArray * 9
+                            drFind("SEQ9") = intPage * 9
                         End If
                     End If
                 End If
@@ -918,16 +900,16 @@ Public Class frmMT2540_品番分析
                 ' are rows 39–77 on page 1. The padding keeps every block full.
                 If intPrint Mod 39 = 0 Then
 
-                    intPage2 = intPageTop
-                    intPageArray = intPageArray + 1
+                    intRow = intRowTop
+                    intPage = intPage + 1
 
-                    If multiPageCnt < intPageArray Then
-                        intPageArray = 1
-                        intPageTop = intPageTop + 39
-                        intPage2 = intPageTop
+                    If multiPageCnt < intPage Then
+                        intPage = 1
+                        intRowTop = intRowTop + 39
+                        intRow = intRowTop
                     End If
                 Else
-                    intPage2 = intPage2 + 1
+                    intRow = intRow + 1
                 End If
             End While
         End If
@@ -1105,8 +1087,6 @@ Public Class frmMT2540_品番分析
 
         gobjCommDB.pfcCSV_Write_Main()
 
-        Dim strFILE_PATH As String = gobjCommDB.mstrCSV_Write_File_Name
-
         'PDFファイル書込前処理
         Select Case gobjCommDB.mintCSV_Write_Status
 
@@ -1214,8 +1194,6 @@ Public Class frmMT2540_品番分析
 
         gobjCommDB.pfcCSV_Write_Main()
 
-        Dim strFILE_PATH As String = gobjCommDB.mstrCSV_Write_File_Name
-
         'ＣＳＶファイル書込前処理
         Select Case gobjCommDB.mintCSV_Write_Status
 
@@ -1306,17 +1284,17 @@ Public Class frmMT2540_品番分析
 
     Private Function fncCSV_Write_Head() As Boolean
 
-        Dim strStringBuilder As String = ""
+        Dim strItem As String = ""
 
         fncCSV_Write_Head = False
 
         '一覧情報の出力
         '帳票名
 
-        strStringBuilder = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "(" & gstrPGMID & ")" & vbCrLf
+        strItem = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "(" & gstrPGMID & ")" & vbCrLf
 
         ' The heading is the only write passed False; every later line passes True.
-        If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, False, strStringBuilder) = True Then
+        If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, False, strItem) = True Then
 
             If fncCSV_Write_Title() = True Then
                 Return True
@@ -1341,7 +1319,7 @@ Public Class frmMT2540_品番分析
 
     Private Function fncCSV_Write_Title() As Boolean
 
-        Dim strStringBuilder As String = ""
+        Dim strItem As String = ""
         Dim intIndex As Integer
 
         Dim drFind As DataRow
@@ -1354,7 +1332,7 @@ Public Class frmMT2540_品番分析
         intIndex = 0
 
         '見出し項目
-        strStringBuilder = "品番,品番名称,カラー,サイズ,"
+        strItem = "品番,品番名称,カラー,サイズ,"
 
         For intIndex = 0 To gintDispTenpoCnt
             objParams(0) = intIndex
@@ -1362,17 +1340,17 @@ Public Class frmMT2540_品番分析
 
             If drFind Is Nothing = False Then
 
-                strStringBuilder = strStringBuilder & gFnc店舗名称取得(drFind("TENPO")) & "_売上,"
-                strStringBuilder = strStringBuilder & gFnc店舗名称取得(drFind("TENPO")) & "_在庫,"
+                strItem = strItem & gFnc店舗名称取得(drFind("TENPO")) & "_売上,"
+                strItem = strItem & gFnc店舗名称取得(drFind("TENPO")) & "_在庫,"
 
             End If
         Next
 
         ' The total headings are always added at the end, after the store pairs.
-        strStringBuilder = strStringBuilder & "合計＿売上,"
-        strStringBuilder = strStringBuilder & "合計＿在庫,"
+        strItem = strItem & "合計＿売上,"
+        strItem = strItem & "合計＿在庫,"
 
-        If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strStringBuilder) = True Then
+        If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strItem) = True Then
 
             Return True
 
@@ -1393,7 +1371,6 @@ Public Class frmMT2540_品番分析
     End Function
 
     Private Function fncCSV_Write_Item() As Boolean
-        Dim intRowcount As Integer = gdtbHinbanAnalysis.Columns.Count
         Dim drMain1 As DataRow
         Dim strItem As String = ""
         Dim intLoop As Integer = 0
@@ -1676,12 +1653,10 @@ Public Class frmMT2540_品番分析
     End Sub
 
     Private Sub subRowPrintHinbanAnalsis_Syori(ByVal dROW As DataRow)
-        Dim intPage As Integer
         Dim intLoop As Integer
         Dim intLoopPage As Integer
         Dim objPrimaryKey(4) As Object
 
-        intPage = 0
         intLoop = 0
 
         gItemData.intMaker = CInt(dROW("MAKER"))
