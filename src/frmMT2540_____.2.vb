@@ -323,8 +323,6 @@ Public Class frmMT2540_店舗分析
     End Sub
 
     Private Sub subMrs明細_Init()
-        'ヘッダー部タイトル文字列
-        Dim strHeaderTitle As String = ""
         'Mrs明細テンプレート変数定義
         Dim k As Integer
         Dim i As Integer
@@ -354,7 +352,6 @@ Public Class frmMT2540_店舗分析
                 .ColumnHeaders(k, 0, k + 1, 1).ForeColor = Color.White
                 .ColumnHeaders(k, 0, k + 1, 1).Font = New System.Drawing.Font("ＭＳ ゴシック", 10)
                 .ColumnHeaders.Merge(New GrapeCity.Win.ElTabelle.TRange(k, 0, k + 1, 0))
-                strHeaderTitle = "TENPO" & i
 
                 If gintDispTenpoCnt = i Then
                     .ColumnHeaders(k, 0).Caption = "合計"
@@ -444,7 +441,6 @@ Public Class frmMT2540_店舗分析
         Dim strSORT As String = "MAKER,HINBAN,COLOR,SIZE "
         Dim i As Integer = 0
         Dim j As Integer
-        Dim frmレコード抽出 As Frmプリント範囲.mFrmプリント範囲 = gFrmプリント範囲
         With gobjCommDB
             If .FncGET_MSG(37, 37) Then
                 gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
@@ -525,7 +521,6 @@ Public Class frmMT2540_店舗分析
         gdtbMain = dtData
         subdtbMain_To_dtbHinbanAnalysis_Syori()
         fnc対象データ取得 = True
-        frmレコード抽出 = Nothing
     End Function
 
     ''' <summary>
@@ -539,14 +534,12 @@ Public Class frmMT2540_店舗分析
         Dim DR As DataRow
         Dim DRNew As DataRow
         Dim intPages As Integer = 0
-        Dim intCol As Integer = 0
-        Dim intSeq As Integer = 0
+        Dim intRowTop As Integer = 0
+        Dim intRow As Integer = 0
         Dim intPage As Integer = 0
-        Dim intCnt As Integer = 0
         Dim j As Integer = 0
         Dim obj() As Object
         Dim K As Integer = 0
-        Dim frmレコード抽出 As Frmプリント範囲.mFrmプリント範囲 = gFrmプリント範囲
 
         With gobjCommDB
             If .FncGET_MSG(37, 37) Then
@@ -575,7 +568,7 @@ Public Class frmMT2540_店舗分析
 
         intPages = 0
         ReDim obj(2)
-        intCol = 0
+        intRowTop = 0
         ' Ten stores go on each printed page. gintDispTenpoCnt counts the total column as its
         ' last entry. For example, 23 entries give Ceiling(2.3) = 3 pages.
         intPages = CInt(Math.Ceiling(gintDispTenpoCnt / 10))
@@ -676,7 +669,6 @@ Public Class frmMT2540_店舗分析
         '' 20161115
 
         j = 0
-        intCnt = 0
         '商品マスタ基準とする
         For i = 1 To K ''20161115
 
@@ -687,15 +679,15 @@ Public Class frmMT2540_店舗分析
             DR("HINBAN") = "zzzzzzzzzzzzzzz" & i
             gdtbTenpoAnalysis.Rows.Add(DR)
         Next
-        intSeq = 0
+        intRow = 0
         intPage = 1
-        intCol = 0
+        intRowTop = 0
         ' Assigns PRINT_ORDER in blocks of 17 products. All pages of one block are numbered before
         ' the next block starts. With 2 pages, orders 1-17 are products 0-16 on page 1, 18-34 are
         ' the same products on page 2, and 35 onward start products 17-33 on page 1.
         If gdtbTenpoAnalysis.Rows.Count > 1 Then
             While j < gdtbPrintTenpoAnalysis.Rows.Count
-                DR = gdtbTenpoAnalysis.Rows(intSeq)
+                DR = gdtbTenpoAnalysis.Rows(intRow)
                 j = j + 1
                 obj(0) = CInt(DR("MAKER"))
                 obj(1) = CStr(DR("HINBAN"))
@@ -729,18 +721,18 @@ Public Class frmMT2540_店舗分析
                     DRNew("SEQ10") = intPage * 10
                     gdtbPrintTenpoAnalysis.Rows.Add(DRNew)
                 End If
-                ' Every 17th row either moves to the next page of the same block (intSeq goes back
-                ' to intCol) or, after the last page, starts the next block at intCol + 17.
+                ' Every 17th row either moves to the next page of the same block (intRow goes back
+                ' to intRowTop) or, after the last page, starts the next block at intRowTop + 17.
                 If j Mod 17 = 0 Then
-                    intSeq = intCol
+                    intRow = intRowTop
                     intPage = intPage + 1
                     If intPages < intPage Then
                         intPage = 1
-                        intCol = intCol + 17
-                        intSeq = intCol
+                        intRowTop = intRowTop + 17
+                        intRow = intRowTop
                     End If
                 Else
-                    intSeq = intSeq + 1
+                    intRow = intRow + 1
                 End If
             End While
         End If
@@ -768,7 +760,6 @@ Public Class frmMT2540_店舗分析
         gdtbPrintTenpoAnalysis.Clear()
         gdtbPrintTenpoAnalysis = dtData2
         fncプリント対象データ取得 = True
-        frmレコード抽出 = Nothing
     End Function
 
 
@@ -886,10 +877,9 @@ Public Class frmMT2540_店舗分析
         gobjCommDB.mstrCSV_Write_Filter = "PDFファイル(*.pdf)|*.PDF"
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".PDF"
         gobjCommDB.pfcCSV_Write_Main()
-        Dim strファイル名 As String = gobjCommDB.mstrCSV_Write_File_Name
-        Dim intパス As Integer = gobjCommDB.mintCSV_Write_Status
+        Dim intStatus As Integer = gobjCommDB.mintCSV_Write_Status
         ' The caller creates the PDF only when this returns 0.
-        Select Case intパス
+        Select Case intStatus
             Case 0
                 With gobjCommDB
                     If .FncGET_MSG(29, 29) Then
@@ -919,7 +909,7 @@ Public Class frmMT2540_店舗分析
                 End With
                 gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
         End Select
-        Return intパス
+        Return intStatus
     End Function
 
 
@@ -942,11 +932,10 @@ Public Class frmMT2540_店舗分析
         gobjCommDB.mstrCSV_Write_Filter = "CSVファイル(*.csv)|*.CSV"
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".CSV"
         gobjCommDB.pfcCSV_Write_Main()
-        Dim strファイル名 As String = gobjCommDB.mstrCSV_Write_File_Name
-        Dim intパス As Integer = gobjCommDB.mintCSV_Write_Status
+        Dim intStatus As Integer = gobjCommDB.mintCSV_Write_Status
         ' Status 0 means a file was chosen and writing proceeds. Every other status only shows a
         ' message.
-        Select Case intパス
+        Select Case intStatus
             Case 0
                 If fncCSV_Write_Head() = True Then
                     If fncCSV_Write_Item() = True Then
@@ -1052,7 +1041,6 @@ Public Class frmMT2540_店舗分析
         Dim j As Integer = 0
         Dim strItem As String = ""
         fncCSV_Write_Item = True
-        Dim intCntMax As Integer = gdtbTenpoAnalysis.Columns.Count
         Dim strURIAGE As String = ""
         Dim strZAIKO As String = ""
 
