@@ -309,8 +309,6 @@ Public Class frmMT2540
     '   備考：
     '--------------------------------------------------------------------------
     Private Sub subXml_to_項目Data()
-        Dim i As Integer
-
         '店舗------------------------------------------------------
         gudt項目Data(0).mintHome = 14
         Dim aryC() As String = Split(mXml画面定義.Xmlタイトル, ",")
@@ -895,9 +893,9 @@ Public Class frmMT2540
             .txt売上期間F.Text = Format("0", "0000/00/00")
             ' 99999999 formatted with "0000/00/00" gives "9999/99/99", the open upper bound, so
             ' the full range applies until the user narrows it.
-            .txt売上期間T.Text = Format(CInt("99999999"), "0000/00/00")
+            .txt売上期間T.Text = Format(99999999, "0000/00/00")
             .txt初回投入日F.Text = Format("0", "0000/00/00")
-            .txt初回投入日T.Text = Format(CInt("99999999"), "0000/00/00")
+            .txt初回投入日T.Text = Format(99999999, "0000/00/00")
 
             ' ----- 2014.04.11 add
             gudt検索条件.strTENPO_CD = ""
@@ -921,7 +919,7 @@ Public Class frmMT2540
             .txt品番T.Text = "zzzzzzzzzzzzzzz"
             ' ----- 2014.04.11 add
 
-            .txt在庫日付F.Text = Format(CDate(Format(Int(CInt(Format(Today(), "yyyyMMdd"))), "0000/00/00")), "yyyy/MM/dd")
+            .txt在庫日付F.Text = Format(Today(), "yyyy/MM/dd")
 
         End With
 
@@ -1009,8 +1007,6 @@ Public Class frmMT2540
     End Sub
 
     Private Sub CntFP_cntFkey_Down(ByVal e As Integer) Handles CntFP.cntFkey_Down
-        Dim i As Integer = 0
-
         Select Case e
             Case 1
                 '-------    終了ボタン処理    -------
@@ -1212,7 +1208,6 @@ Public Class frmMT2540
 
         Dim dtvSort As DataView
         Dim drowview As DataRowView
-        Dim drowview1 As DataRowView
         Dim drowview2 As DataRowView
         Dim drowview3 As DataRowView
 
@@ -1446,8 +1441,6 @@ Public Class frmMT2540
     End Sub
 
     Private Sub subHome_Key_Down(ByVal intHome As Integer)
-        Dim strSqlWhere As String = ""
-        Dim strSqlGroup As String = ""
         Dim int_MASTER As Integer
         With ModMT2540_Main.gFrmMs_Get
             .mblnInCond1_Flag = False
@@ -1463,8 +1456,6 @@ Public Class frmMT2540
             .mlngInCond1_To = 999999999
 
             int_MASTER = 30
-            strSqlWhere = ""
-            strSqlGroup = ""
 
             .mintInMaster = int_MASTER
             .mintInKaisya = gintIni会社
@@ -2067,8 +2058,6 @@ Public Class frmMT2540
         End With
     End Sub
     Private Sub sub集計明細_共通項目作成()
-
-        Dim strTable1 As String = ""
 
 
         With gFrm集計明細
