@@ -546,7 +546,7 @@ Public Class RptLP2545TenpoAnalysis_Out
     '　　　：e      イベント　：
     '　戻値   ：
     '--------------------------------------------------
-    Private Sub RptMT2201_Out_DataInitialize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.DataInitialize
+    Private Sub RptLP2545TenpoAnalysis_Out_DataInitialize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.DataInitialize
 
         ' The page group footer is made visible here whatever the layout says.
         GrpFPAGE.Visible = True
@@ -600,9 +600,7 @@ Public Class RptLP2545TenpoAnalysis_Out
     '　機能： レポートのデータフェッチイベント
     '　引数： e イベント
     '　戻値： なし
-    Private Sub RptMT2201_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
-
-        Dim columncount As Integer = gdtbPrintTenpoAnalysis.Columns.Count
+    Private Sub RptLP2545TenpoAnalysis_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
 
         ' The report ends once mintI reaches the row count. With an empty table the first fetch
         ' already sets EOF, and no detail line is printed.

@@ -364,7 +364,7 @@ Public Class RptLP2545HinbanAnalysis_Out
 
 #Region "【　 データ　取得処理 　】"
 
-    Private Sub RptMT2201_Out_DataInitialize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.DataInitialize
+    Private Sub RptLP2545HinbanAnalysis_Out_DataInitialize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.DataInitialize
 
         ' 最終ページを付ける際に使用
         Me.GrpFPAGE.Visible = True
@@ -422,8 +422,7 @@ Public Class RptLP2545HinbanAnalysis_Out
 
     End Sub
 
-    Private Sub RptMT2201_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
-        Dim columns As Integer = gdtbPrintHinbanAnalysis.Columns.Count
+    Private Sub RptLP2545HinbanAnalysis_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
         '読込データ格納用
         Dim aobj(0) As Object
 
