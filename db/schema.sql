@@ -1,5 +1,5 @@
 -- LP2545 database (PostgreSQL in place of the Oracle server).
--- NVL as the given SQL uses it.
+-- NVL, the Oracle function that the program's SQL uses.
 CREATE OR REPLACE FUNCTION nvl(anyelement, anyelement) RETURNS anyelement
     AS 'SELECT COALESCE($1, $2)' LANGUAGE sql IMMUTABLE;
 

@@ -41,7 +41,7 @@ Public Class Frm集計明細
 
     ' Grouping slot -> column: 3 store, 8 item, 26 品番 (with its maker), 27/28 colour / size code,
     ' 32/33 colour / size name, 10 product code
-    Private Shared ReadOnly mstrGroupCol As New Dictionary(Of Integer, String) From {
+    Private Shared ReadOnly mdicGroupCol As New Dictionary(Of Integer, String) From {
         {3, "M.TENPO"}, {8, "S.BUMON"}, {26, "S.MAKER, S.HINBAN"}, {27, "S.COLOR"}, {28, "S.SIZE"},
         {32, "C.NM"}, {33, "Z.NM"}, {10, "S.CD"}}
 
@@ -120,7 +120,7 @@ Public Class Frm集計明細
 
         ' Grouped columns in the order of intGroup
         Dim lstGroup As New List(Of KeyValuePair(Of Integer, String))
-        For Each kv As KeyValuePair(Of Integer, String) In mstrGroupCol
+        For Each kv As KeyValuePair(Of Integer, String) In mdicGroupCol
             If gPara基本(kv.Key).intGroup >= 0 Then lstGroup.Add(New KeyValuePair(Of Integer, String)(gPara基本(kv.Key).intGroup, kv.Value))
         Next
         Dim strGroup As String = String.Join(", ", lstGroup.OrderBy(Function(kv) kv.Key).Select(Function(kv) kv.Value))

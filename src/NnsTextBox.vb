@@ -64,10 +64,9 @@ Namespace NnsTextBox
             Dim blnOK As Boolean = strDigits.Length = 8 AndAlso Decimal.TryParse(strDigits, decValue) _
                 AndAlso decValue >= NnsMinValue AndAlso decValue <= NnsMaxValue
             If blnOK Then
-                Dim strDate As String = Format(decValue, NnsFormat)
                 blnOK = strDigits = "00000000" OrElse strDigits = "99999999" OrElse
                     DateTime.TryParseExact(strDigits, "yyyyMMdd", Nothing, Globalization.DateTimeStyles.None, Nothing)
-                If blnOK Then Me.Text = strDate
+                If blnOK Then Me.Text = Format(decValue, NnsFormat)
             End If
             If Not blnOK Then
                 MsgBox(NnsMsg)
