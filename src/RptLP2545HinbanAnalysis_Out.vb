@@ -553,17 +553,14 @@ Public Class RptLP2545HinbanAnalysis_Out
             If Microsoft.VisualBasic.Left(Row_Main.Item("HINBAN"), 15) <> "zzzzzzzzzzzzzzz" Then
                 Detail.BackColor = System.Drawing.Color.Gainsboro
             Else
-                ' An uninitialised Color is Color.Empty. The Detail section object is reused for
-                ' every record, so the grey set for a new product has to be cleared explicitly, or
-                ' it stays on every following row.
-                Dim tmpcolor As System.Drawing.Color
-                Detail.BackColor = tmpcolor
+                ' The Detail section object is reused for every record, so the grey set for a new
+                ' product has to be cleared explicitly, or it stays on every following row.
+                Detail.BackColor = System.Drawing.Color.Empty
             End If
         Else
             Me.txtHINBAN.Visible = False
             Me.txtHINBAN_NM.Visible = False
-            Dim tmpcolor As System.Drawing.Color
-            Detail.BackColor = tmpcolor
+            Detail.BackColor = System.Drawing.Color.Empty
             '4行同品番の場合、カラーが同一の時は非表示にする
             If Me.txtCOLOR.Text <> strBuffColor Then
                 Me.txtCOLOR.Visible = True

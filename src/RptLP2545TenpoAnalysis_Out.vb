@@ -696,15 +696,14 @@ Public Class RptLP2545TenpoAnalysis_Out
         If Left(Row_Main.Item("HINBAN"), 15) <> "zzzzzzzzzzzzzzz" Then
             Detail.AddBookmark("(品番：" + txtHINBAN.Text + ")" + txtHINBAN_NM.Text)
         End If
-        Dim item As Color
 
         ' i counts detail rows within a group, starting at 0. Rows 0, 2, 4 and so on are
-        ' Gainsboro, and the rest get the default Color, which is Color.Empty. For example, the
-        ' 3rd row of a group has i = 2 and is grey.
+        ' Gainsboro, and the rest get Color.Empty. For example, the 3rd row of a group has i = 2
+        ' and is grey.
         If i Mod 2 = 0 Then
             Detail.BackColor = Color.Gainsboro
         Else
-            Detail.BackColor = item
+            Detail.BackColor = Color.Empty
         End If
         i += 1
     End Sub

@@ -1300,7 +1300,6 @@ Public Class frmMT2540
                 Call subdtbMain_To_dtbDispTenpo_Syori()
 
                 Dim dTemp As DataTable
-                dTemp = gdtbDispTenpo.Clone
 
                 strOrder = "SEQ"
 

@@ -460,7 +460,7 @@ Public Class frmMT2540_品番分析
     Private Sub subMrs明細_Date_set()
         Dim blnInitFlg As Boolean = False
         Dim intLayerNO As Integer
-        Dim Maker1 As Integer = 0
+        Dim intMaker As Integer = 0
         Dim objParams(0) As Object
         Dim drFind As DataRow
         Dim drMain1 As DataRow
@@ -500,7 +500,7 @@ Public Class frmMT2540_品番分析
                         End If
                     End If
                 End If
-                Maker1 = drMain1("MAKER")
+                intMaker = drMain1("MAKER")
                 strHINBAN = drMain1("HINBAN")
                 strCOLOR = drMain1("COLOR")
                 blnInitFlg = True
@@ -519,7 +519,7 @@ Public Class frmMT2540_品番分析
                 Next
 
             Else
-                If Maker1.Equals(CInt(drMain1("MAKER"))) AndAlso strHINBAN.Equals(CStr(drMain1("HINBAN"))) Then
+                If intMaker.Equals(CInt(drMain1("MAKER"))) AndAlso strHINBAN.Equals(CStr(drMain1("HINBAN"))) Then
                     ' An unchanged colour is left blank so only changes show.
                     If strCOLOR.Equals(CStr(drMain1("COLOR"))) Then
                     Else
@@ -556,7 +556,7 @@ Public Class frmMT2540_品番分析
 
                     mrs明細(inti, "HINBAN_NM").Value = gFnc品番名称取得(drMain1("HINBAN"))
 
-                    Maker1 = drMain1("MAKER")
+                    intMaker = drMain1("MAKER")
                     strHINBAN = drMain1("HINBAN")
 
                     '明細にデータをセット
@@ -656,8 +656,6 @@ Public Class frmMT2540_品番分析
 
         TempDataTable = gdtbMain.Clone
 
-        DataView1 = gdtbMain.DefaultView
-        TempDataTable = gdtbMain.Clone
         ' subdtbMain_To_dtbPrintHinbanAnalysis_Syori totals consecutive rows and flushes the total
         ' when the key changes. The source must therefore be ordered by maker, product, colour,
         ' size and store, or one group would be split into several totals.

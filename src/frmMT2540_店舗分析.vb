@@ -508,8 +508,6 @@ Public Class frmMT2540_店舗分析
         strSORT = "MAKER,HINBAN,COLOR,SIZE"
         Dim dvData As DataView = gdtbMain.DefaultView
         Dim dtData As DataTable = gdtbMain.Clone
-        dvData = gdtbMain.DefaultView
-        dtData = gdtbMain.Clone
         ' Setting DataView.Sort does not reorder the table's rows. Importing through the view into
         ' a clone is what makes the physical order sorted for the row-by-row processing that
         ' follows.
@@ -553,17 +551,14 @@ Public Class frmMT2540_店舗分析
 
         ' The grouping in subRowPrintTenpoAnalsis_Syori depends on this MAKER,HINBAN order.
         strSORT = "MAKER,HINBAN,TENPO"
-        Dim dvData0 As DataView = gdtbMain.DefaultView
-        Dim dtData0 As DataTable = gdtbMain.Clone()
-
-        dvData0 = gdtbMain.DefaultView
-        dtData0 = gdtbMain.Clone()
-        dvData0.Sort = strSORT
-        For Each drv As DataRowView In dvData0
-            dtData0.ImportRow(drv.Row)
+        Dim dvMain As DataView = gdtbMain.DefaultView
+        Dim dtMain As DataTable = gdtbMain.Clone()
+        dvMain.Sort = strSORT
+        For Each drv As DataRowView In dvMain
+            dtMain.ImportRow(drv.Row)
         Next
         gdtbMain.Clear()
-        gdtbMain = dtData0
+        gdtbMain = dtMain
         subdtbMain_To_dtbPrintTenpoAnalysis_Syori()
 
         intPages = 0
@@ -605,18 +600,15 @@ Public Class frmMT2540_店舗分析
         Next
 
         strSORT = "PAGE,SEQ1"
-        Dim dvData00 As DataView = gdtbPrintTenpoAnalysis.DefaultView
-        Dim dtData00 As DataTable = gdtbPrintTenpoAnalysis.Clone()
+        Dim dvPage As DataView = gdtbPrintTenpoAnalysis.DefaultView
+        Dim dtPage As DataTable = gdtbPrintTenpoAnalysis.Clone()
 
-        dvData00 = gdtbPrintTenpoAnalysis.DefaultView
-        dtData00 = gdtbPrintTenpoAnalysis.Clone()
-
-        dvData00.Sort = strSORT
-        For Each drv As DataRowView In dvData00
-            dtData00.ImportRow(drv.Row)
+        dvPage.Sort = strSORT
+        For Each drv As DataRowView In dvPage
+            dtPage.ImportRow(drv.Row)
         Next
         gdtbPrintTenpoAnalysis.Clear()
-        gdtbPrintTenpoAnalysis = dtData00
+        gdtbPrintTenpoAnalysis = dtPage
 
         K = 0
         ' Pads the product count up to the next multiple of 17 rows. For example, 40 products
@@ -657,15 +649,15 @@ Public Class frmMT2540_店舗分析
         Next
 
         strSORT = "PAGE,SEQ1"
-        Dim dvData000 As DataView = gdtbPrintTenpoAnalysis.DefaultView
-        Dim dtData000 As DataTable = gdtbPrintTenpoAnalysis.Clone()
+        Dim dvPadded As DataView = gdtbPrintTenpoAnalysis.DefaultView
+        Dim dtPadded As DataTable = gdtbPrintTenpoAnalysis.Clone()
 
-        dvData000.Sort = strSORT
-        For Each drv As DataRowView In dvData000
-            dtData000.ImportRow(drv.Row)
+        dvPadded.Sort = strSORT
+        For Each drv As DataRowView In dvPadded
+            dtPadded.ImportRow(drv.Row)
         Next
         gdtbPrintTenpoAnalysis.Clear()
-        gdtbPrintTenpoAnalysis = dtData000
+        gdtbPrintTenpoAnalysis = dtPadded
         '' 20161115
 
         j = 0
@@ -750,15 +742,15 @@ Public Class frmMT2540_店舗分析
         ' PRINT_ORDER sets the final print sequence. Rows never numbered in the loop keep the
         ' default 0 and sort first.
         strSORT = "PRINT_ORDER"
-        Dim dvData2 As DataView = gdtbPrintTenpoAnalysis.DefaultView
-        Dim dtData2 As DataTable = gdtbPrintTenpoAnalysis.Clone()
+        Dim dvOrder As DataView = gdtbPrintTenpoAnalysis.DefaultView
+        Dim dtOrder As DataTable = gdtbPrintTenpoAnalysis.Clone()
 
-        dvData2.Sort = strSORT
-        For Each drv As DataRowView In dvData2
-            dtData2.ImportRow(drv.Row)
+        dvOrder.Sort = strSORT
+        For Each drv As DataRowView In dvOrder
+            dtOrder.ImportRow(drv.Row)
         Next
         gdtbPrintTenpoAnalysis.Clear()
-        gdtbPrintTenpoAnalysis = dtData2
+        gdtbPrintTenpoAnalysis = dtOrder
         fncプリント対象データ取得 = True
     End Function
 
