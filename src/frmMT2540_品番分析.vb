@@ -124,11 +124,11 @@ Public Class frmMT2540_品番分析
         Me.CntFP.mcntFP_Init()
         Me.CntFP.mcntFPintF_FUNC(0) = True
 
-        Me.CntFP.mcntFPintF_FUNC(1) = True
-        Me.CntFP.mcntFPstrL_NAME(1) = "F" & 1
-        Me.CntFP.mcntFPstrB_NAME(1) = "戻る"
-        Me.CntFP.mcntFPcolBColor(1) = Color.LightCoral
-        Me.CntFP.mcntFPcolFColor(1) = Color.Black
+        Me.CntFP.mcntFPintF_FUNC(F終了) = True
+        Me.CntFP.mcntFPstrL_NAME(F終了) = "F" & F終了
+        Me.CntFP.mcntFPstrB_NAME(F終了) = "戻る"
+        Me.CntFP.mcntFPcolBColor(F終了) = Color.LightCoral
+        Me.CntFP.mcntFPcolFColor(F終了) = Color.Black
 
         Me.CntFP.mcntFPintF_FUNC(F中止) = False
         Me.CntFP.mcntFPstrL_NAME(F中止) = "F" & F中止
@@ -207,7 +207,7 @@ Public Class frmMT2540_品番分析
                 Me.Cursor = Cursors.WaitCursor
 
                 Me.CntFP.mcntFPstrMsg = "実行中です。"
-                Me.CntFP.cntsubFP_Disp(F印刷)
+                Me.CntFP.cntsubFP_Disp(5)
                 Me.Refresh()
 
                 If fncプリント対象データ取得() = False Then
@@ -222,7 +222,7 @@ Public Class frmMT2540_品番分析
 
                     frmPrintHinbanAnalysis.Dispose()
                     frmPrintHinbanAnalysis = Nothing
-                    CntFP.cntsubFP_Disp(F終了)
+                    CntFP.cntsubFP_Disp(1)
                     ' The print table is released after each use and rebuilt on the next output
                     ' key.
                     gdtbPrintHinbanAnalysis = Nothing
@@ -231,7 +231,7 @@ Public Class frmMT2540_品番分析
                 Me.Cursor = Cursors.Default
 
                 Me.CntFP.mcntFPstrMsg = ""
-                Me.CntFP.cntsubFP_Disp(F印刷)
+                Me.CntFP.cntsubFP_Disp(5)
 
                 mblnDoubleAction = False
 
@@ -240,7 +240,7 @@ Public Class frmMT2540_品番分析
 
                 Me.Cursor = Cursors.WaitCursor
                 Me.CntFP.mcntFPstrMsg = "実行中です。"
-                Me.CntFP.cntsubFP_Disp(F印刷)
+                Me.CntFP.cntsubFP_Disp(5)
                 Me.Refresh()
 
                 If fncプリント対象データ取得() = False Then
@@ -253,14 +253,14 @@ Public Class frmMT2540_品番分析
 
                     frmPrintHinbanAnalysis.Dispose()
                     frmPrintHinbanAnalysis = Nothing
-                    Me.CntFP.cntsubFP_Disp(F終了)
+                    Me.CntFP.cntsubFP_Disp(1)
                     gdtbPrintHinbanAnalysis = Nothing
                 End If
 
                 Me.Cursor = Cursors.Default
 
                 Me.CntFP.mcntFPstrMsg = ""
-                Me.CntFP.cntsubFP_Disp(F印刷)
+                Me.CntFP.cntsubFP_Disp(5)
 
                 mblnDoubleAction = False
 
@@ -269,7 +269,7 @@ Public Class frmMT2540_品番分析
 
                 Me.Cursor = Cursors.WaitCursor
                 Me.CntFP.mcntFPstrMsg = "実行中です。"
-                Me.CntFP.cntsubFP_Disp(F印刷)
+                Me.CntFP.cntsubFP_Disp(5)
                 Me.Refresh()
 
                 '**** 17/10/02 修正 ****
@@ -287,7 +287,7 @@ Public Class frmMT2540_品番分析
 
                         frmPrintHinbanAnalysis.Dispose()
                         frmPrintHinbanAnalysis = Nothing
-                        Me.CntFP.cntsubFP_Disp(F終了)
+                        Me.CntFP.cntsubFP_Disp(1)
                         gdtbPrintHinbanAnalysis = Nothing
 
                     End If
@@ -298,7 +298,7 @@ Public Class frmMT2540_品番分析
                 Me.Cursor = Cursors.Default
 
                 Me.CntFP.mcntFPstrMsg = ""
-                Me.CntFP.cntsubFP_Disp(F印刷)
+                Me.CntFP.cntsubFP_Disp(5)
 
                 mblnDoubleAction = False
 
@@ -307,7 +307,7 @@ Public Class frmMT2540_品番分析
 
                 Me.Cursor = Cursors.WaitCursor
                 Me.CntFP.mcntFPstrMsg = "実行中です。"
-                Me.CntFP.cntsubFP_Disp(F印刷)
+                Me.CntFP.cntsubFP_Disp(5)
                 Me.Refresh()
 
                 If fncプリント対象データ取得() = False Then
@@ -324,7 +324,7 @@ Public Class frmMT2540_品番分析
                 Me.Cursor = Cursors.Default
 
                 Me.CntFP.mcntFPstrMsg = gFrmプリント範囲.CntFP.mcntFPstrMsg
-                Me.CntFP.cntsubFP_Disp(F印刷)
+                Me.CntFP.cntsubFP_Disp(5)
 
                 mblnDoubleAction = False
 
@@ -1499,13 +1499,13 @@ Public Class frmMT2540_品番分析
             .mcntFPcolBColor(1) = Color.LightCoral
             .mcntFPcolFColor(1) = Color.Black
 
-            .mcntFPintF_FUNC(3) = False
+            .mcntFPintF_FUNC(F中止) = False
             .mcntFPstrL_NAME(F中止) = "F3"
             .mcntFPstrB_NAME(F中止) = "中止"
             .mcntFPcolBColor(F中止) = Color.LightPink
             .mcntFPcolFColor(F中止) = Color.Red
 
-            .mcntFPintF_FUNC(5) = False
+            .mcntFPintF_FUNC(F印刷) = False
             .mcntFPstrL_NAME(F印刷) = "F5"
             .mcntFPstrB_NAME(F印刷) = "表示"
             .mcntFPcolBColor(F印刷) = gcolB表示
@@ -1529,17 +1529,17 @@ Public Class frmMT2540_品番分析
             .mcntFPcolBColor(FＣＳＶ) = gcolBＣＳＶ
             .mcntFPcolFColor(FＣＳＶ) = gcolFＣＳＶ
 
-            .mcntFPintF_FUNC(F全解除) = False
-            .mcntFPstrL_NAME(F全解除) = "F11"
-            .mcntFPstrB_NAME(F全解除) = "検索"
-            .mcntFPcolBColor(F全解除) = Color.LightGray
-            .mcntFPcolFColor(F全解除) = Color.Black
+            .mcntFPintF_FUNC(11) = False
+            .mcntFPstrL_NAME(11) = "F11"
+            .mcntFPstrB_NAME(11) = "検索"
+            .mcntFPcolBColor(11) = Color.LightGray
+            .mcntFPcolFColor(11) = Color.Black
 
-            .mcntFPintF_FUNC(F表示) = False
-            .mcntFPstrL_NAME(F表示) = "F12"
-            .mcntFPstrB_NAME(F表示) = "実行"
-            .mcntFPcolBColor(F表示) = Color.White
-            .mcntFPcolFColor(F表示) = Color.Black
+            .mcntFPintF_FUNC(12) = False
+            .mcntFPstrL_NAME(12) = "F12"
+            .mcntFPstrB_NAME(12) = "実行"
+            .mcntFPcolBColor(12) = Color.White
+            .mcntFPcolFColor(12) = Color.Black
 
             .mcntFPintF_FUNC(13) = False
             .mcntFPstrL_NAME(13) = "F1 "

@@ -123,36 +123,36 @@ Public Class frmMT2540_店舗分析
         'ファンクションキー名称設定
         'ファンクションキー表示・非表示設定
         CntFP.mcntFPintF_FUNC(0) = True
-        CntFP.mcntFPintF_FUNC(1) = True
-        CntFP.mcntFPstrL_NAME(1) = "F" & F終了
-        CntFP.mcntFPstrB_NAME(1) = "戻る"
-        CntFP.mcntFPcolBColor(1) = Color.LightCoral
-        CntFP.mcntFPcolFColor(1) = Color.Black
-        CntFP.mcntFPintF_FUNC(3) = False
-        CntFP.mcntFPstrL_NAME(3) = "F" & F中止
-        CntFP.mcntFPstrB_NAME(3) = "中止"
-        CntFP.mcntFPcolBColor(3) = Color.LightPink
-        CntFP.mcntFPcolFColor(3) = Color.Red
-        CntFP.mcntFPintF_FUNC(5) = True
-        CntFP.mcntFPstrL_NAME(5) = "F" & F印刷
-        CntFP.mcntFPstrB_NAME(5) = "表示"
-        CntFP.mcntFPcolBColor(5) = gcolB表示
-        CntFP.mcntFPcolFColor(5) = gcolF表示
-        CntFP.mcntFPintF_FUNC(6) = True
-        CntFP.mcntFPstrL_NAME(6) = "F" & F即印刷
-        CntFP.mcntFPstrB_NAME(6) = "即印刷"
-        CntFP.mcntFPcolBColor(6) = gcolB即印字
-        CntFP.mcntFPcolFColor(6) = gcolF即印字
-        CntFP.mcntFPintF_FUNC(7) = True
-        CntFP.mcntFPstrL_NAME(7) = "F" & FＰＤＦ
-        CntFP.mcntFPstrB_NAME(7) = "ＰＤＦ"
-        CntFP.mcntFPcolBColor(7) = gcolBＰＤＦ
-        CntFP.mcntFPcolFColor(7) = gcolFＰＤＦ
-        CntFP.mcntFPintF_FUNC(8) = True
-        CntFP.mcntFPstrL_NAME(8) = "F" & FＣＳＶ
-        CntFP.mcntFPstrB_NAME(8) = "ＣＳＶ"
-        CntFP.mcntFPcolBColor(8) = gcolBＣＳＶ
-        CntFP.mcntFPcolFColor(8) = gcolFＣＳＶ
+        CntFP.mcntFPintF_FUNC(F終了) = True
+        CntFP.mcntFPstrL_NAME(F終了) = "F" & F終了
+        CntFP.mcntFPstrB_NAME(F終了) = "戻る"
+        CntFP.mcntFPcolBColor(F終了) = Color.LightCoral
+        CntFP.mcntFPcolFColor(F終了) = Color.Black
+        CntFP.mcntFPintF_FUNC(F中止) = False
+        CntFP.mcntFPstrL_NAME(F中止) = "F" & F中止
+        CntFP.mcntFPstrB_NAME(F中止) = "中止"
+        CntFP.mcntFPcolBColor(F中止) = Color.LightPink
+        CntFP.mcntFPcolFColor(F中止) = Color.Red
+        CntFP.mcntFPintF_FUNC(F印刷) = True
+        CntFP.mcntFPstrL_NAME(F印刷) = "F" & F印刷
+        CntFP.mcntFPstrB_NAME(F印刷) = "表示"
+        CntFP.mcntFPcolBColor(F印刷) = gcolB表示
+        CntFP.mcntFPcolFColor(F印刷) = gcolF表示
+        CntFP.mcntFPintF_FUNC(F即印刷) = True
+        CntFP.mcntFPstrL_NAME(F即印刷) = "F" & F即印刷
+        CntFP.mcntFPstrB_NAME(F即印刷) = "即印刷"
+        CntFP.mcntFPcolBColor(F即印刷) = gcolB即印字
+        CntFP.mcntFPcolFColor(F即印刷) = gcolF即印字
+        CntFP.mcntFPintF_FUNC(FＰＤＦ) = True
+        CntFP.mcntFPstrL_NAME(FＰＤＦ) = "F" & FＰＤＦ
+        CntFP.mcntFPstrB_NAME(FＰＤＦ) = "ＰＤＦ"
+        CntFP.mcntFPcolBColor(FＰＤＦ) = gcolBＰＤＦ
+        CntFP.mcntFPcolFColor(FＰＤＦ) = gcolFＰＤＦ
+        CntFP.mcntFPintF_FUNC(FＣＳＶ) = True
+        CntFP.mcntFPstrL_NAME(FＣＳＶ) = "F" & FＣＳＶ
+        CntFP.mcntFPstrB_NAME(FＣＳＶ) = "ＣＳＶ"
+        CntFP.mcntFPcolBColor(FＣＳＶ) = gcolBＣＳＶ
+        CntFP.mcntFPcolFColor(FＣＳＶ) = gcolFＣＳＶ
         CntFP.mcntFPintF_FUNC(F全選択) = True
         CntFP.mcntFPstrL_NAME(F全選択) = "F" & F全選択
         CntFP.mcntFPstrB_NAME(F全選択) = "全選択"
@@ -202,7 +202,7 @@ Public Class frmMT2540_店舗分析
                 End If
                 Me.Cursor = Cursors.WaitCursor
                 CntFP.mcntFPstrMsg = "実行中です。"
-                CntFP.cntsubFP_Disp(F印刷)
+                CntFP.cntsubFP_Disp(5)
                 Me.Refresh()
                 If fncプリント対象データ取得() Then
                     ' Set before ShowDialog. In this handler, 1, 2 and 3 correspond to F5, F6 and
@@ -211,14 +211,14 @@ Public Class frmMT2540_店舗分析
                     frmPrintTenpoAnalysis.ShowDialog()
                     frmPrintTenpoAnalysis.Dispose()
                     frmPrintTenpoAnalysis = Nothing
-                    CntFP.cntsubFP_Disp(F終了)
+                    CntFP.cntsubFP_Disp(1)
                     ' The print table is released after use. Each run rebuilds it through
                     ' subPrintTenpoAnalysisDataTable_Set.
                     gdtbPrintTenpoAnalysis = Nothing
                 End If
                 Me.Cursor = Cursors.Default
                 CntFP.mcntFPstrMsg = ""
-                CntFP.cntsubFP_Disp(F印刷)
+                CntFP.cntsubFP_Disp(5)
                 mblnDoubleAction = False  'ダブルアクション解除
             Case F即印刷    '即印刷
                 If mblnDoubleAction = True Then
@@ -226,19 +226,19 @@ Public Class frmMT2540_店舗分析
                 End If
                 Me.Cursor = Cursors.WaitCursor
                 CntFP.mcntFPstrMsg = "実行中です。"
-                CntFP.cntsubFP_Disp(F印刷)
+                CntFP.cntsubFP_Disp(5)
                 Me.Refresh()
                 If fncプリント対象データ取得() Then
                     gintPrintType = 2
                     frmPrintTenpoAnalysis.ShowDialog()
                     frmPrintTenpoAnalysis.Dispose()
                     frmPrintTenpoAnalysis = Nothing
-                    CntFP.cntsubFP_Disp(F終了)
+                    CntFP.cntsubFP_Disp(1)
                     gdtbPrintTenpoAnalysis = Nothing
                 End If
                 Me.Cursor = Cursors.Default
                 CntFP.mcntFPstrMsg = ""
-                CntFP.cntsubFP_Disp(F印刷)
+                CntFP.cntsubFP_Disp(5)
                 mblnDoubleAction = False  'ダブルアクション解除
             Case FＰＤＦ   'ＰＤＦ
                 If mblnDoubleAction = True Then
@@ -246,7 +246,7 @@ Public Class frmMT2540_店舗分析
                 End If
                 Me.Cursor = Cursors.WaitCursor
                 CntFP.mcntFPstrMsg = "実行中です。"
-                CntFP.cntsubFP_Disp(F印刷)
+                CntFP.cntsubFP_Disp(5)
                 Me.Refresh()
                 If fncプリント対象データ取得() Then
                     If fncPDFFile_Out() = 0 Then
@@ -255,13 +255,13 @@ Public Class frmMT2540_店舗分析
                         frmPrintTenpoAnalysis.ShowDialog()
                         frmPrintTenpoAnalysis.Dispose()
                         frmPrintTenpoAnalysis = Nothing
-                        CntFP.cntsubFP_Disp(F終了)
+                        CntFP.cntsubFP_Disp(1)
                         gdtbPrintTenpoAnalysis = Nothing
                     End If
                 End If
                 Me.Cursor = Cursors.Default
                 CntFP.mcntFPstrMsg = ""
-                CntFP.cntsubFP_Disp(F印刷)
+                CntFP.cntsubFP_Disp(5)
                 mblnDoubleAction = False  'ダブルアクション解除
             Case FＣＳＶ   'ＣＳＶ
                 If mblnDoubleAction = True Then
@@ -269,7 +269,7 @@ Public Class frmMT2540_店舗分析
                 End If
                 Me.Cursor = Cursors.WaitCursor
                 CntFP.mcntFPstrMsg = "実行中です。"
-                CntFP.cntsubFP_Disp(F印刷)
+                CntFP.cntsubFP_Disp(5)
                 Me.Refresh()
                 If fncプリント対象データ取得() Then
                     subＣＳＶ書出処理()
@@ -277,7 +277,7 @@ Public Class frmMT2540_店舗分析
                 End If
                 Me.Cursor = Cursors.Default
                 CntFP.mcntFPstrMsg = gFrmプリント範囲.CntFP.mcntFPstrMsg
-                CntFP.cntsubFP_Disp(F印刷)
+                CntFP.cntsubFP_Disp(5)
                 mblnDoubleAction = False  'ダブルアクション解除
             Case F表示
                 If mblnDoubleAction = True Then
@@ -285,7 +285,7 @@ Public Class frmMT2540_店舗分析
                 End If
                 Me.Cursor = Cursors.WaitCursor
                 CntFP.mcntFPstrMsg = "実行中です。"
-                CntFP.cntsubFP_Disp(F印刷)
+                CntFP.cntsubFP_Disp(5)
                 Me.Refresh()
 
                 intCnt = 0
@@ -304,7 +304,7 @@ Public Class frmMT2540_店舗分析
                         frmsub.Dispose()
                         gHeaderTitle = "店舗分析"
                         frmsub = Nothing
-                        Me.CntFP.cntsubFP_Disp(F終了)
+                        Me.CntFP.cntsubFP_Disp(1)
                     End If
                 Else
                     With gobjCommDB
@@ -315,7 +315,7 @@ Public Class frmMT2540_店舗分析
                 End If
                 Me.Cursor = Cursors.Default
                 CntFP.mcntFPstrMsg = ""
-                CntFP.cntsubFP_Disp(F印刷)
+                CntFP.cntsubFP_Disp(5)
                 mblnDoubleAction = False  'ダブルアクション解除
         End Select
         mrs明細.Focus()
@@ -1131,16 +1131,16 @@ Public Class frmMT2540_店舗分析
             .mcntFPstrB_NAME(8) = "ＣＳＶ"
             .mcntFPcolBColor(8) = gcolBＣＳＶ
             .mcntFPcolFColor(8) = gcolFＣＳＶ
-            .mcntFPintF_FUNC(F全解除) = False
-            .mcntFPstrL_NAME(F全解除) = "F11"
-            .mcntFPstrB_NAME(F全解除) = "検索"
-            .mcntFPcolBColor(F全解除) = Color.LightGray
-            .mcntFPcolFColor(F全解除) = Color.Black
-            .mcntFPintF_FUNC(F表示) = False
-            .mcntFPstrL_NAME(F表示) = "F12"
-            .mcntFPstrB_NAME(F表示) = "実行"
-            .mcntFPcolBColor(F表示) = Color.White
-            .mcntFPcolFColor(F表示) = Color.Black
+            .mcntFPintF_FUNC(11) = False
+            .mcntFPstrL_NAME(11) = "F11"
+            .mcntFPstrB_NAME(11) = "検索"
+            .mcntFPcolBColor(11) = Color.LightGray
+            .mcntFPcolFColor(11) = Color.Black
+            .mcntFPintF_FUNC(12) = False
+            .mcntFPstrL_NAME(12) = "F12"
+            .mcntFPstrB_NAME(12) = "実行"
+            .mcntFPcolBColor(12) = Color.White
+            .mcntFPcolFColor(12) = Color.Black
 
 
             .mcntFPintF_FUNC(13) = False
