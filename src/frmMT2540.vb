@@ -1198,7 +1198,7 @@ Public Class frmMT2540
         Dim drowWk As DataRow   ' ----- add 2016/04/19
         Dim i, j As Integer
 
-        Dim int取引先 As Integer
+        Dim int店舗 As Integer
 
 
         Dim Temp As DataTable
@@ -1259,14 +1259,14 @@ Public Class frmMT2540
                 For i = 0 To gdtbMain.Rows.Count - 1
                     drowWk = gdtbMain.Rows(i)
                     If blnRtn = False Then
-                        int取引先 = CInt(drowWk("TENPO"))
+                        int店舗 = CInt(drowWk("TENPO"))
                         drowWk("SEQ") = j
                         blnRtn = True
                     Else
-                        If int取引先.Equals(CInt(drowWk("TENPO"))) Then
+                        If int店舗.Equals(CInt(drowWk("TENPO"))) Then
                         Else  ' 次のコード回ってきた
                             j = j + 1
-                            int取引先 = CInt(drowWk("TENPO"))
+                            int店舗 = CInt(drowWk("TENPO"))
                         End If
                         drowWk("SEQ") = j
                     End If
